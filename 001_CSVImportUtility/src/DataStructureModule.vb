@@ -9,7 +9,7 @@ Imports System.Runtime.InteropServices
 '****************************************************************************************************
 #End Region
 
-Module DataStructureModule
+Public Module DataStructureModule
 
 #Region "Structure Declarations"
 

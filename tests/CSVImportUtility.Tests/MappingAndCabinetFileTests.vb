@@ -1,0 +1,38 @@
+''' <summary>
+''' The program's own rules on the files it keeps in its working folder: CabinetInfo.xml, CSV lines.
+''' </summary>
+<Collection("appPath")>
+Public Class MappingAndCabinetFileTests
+    Implements IDisposable
+
+    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
+    Private ReadOnly sDir As String
+
+    Public Sub New()
+        sDir = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sDir)
+        mdlGlobal.appPath = sDir
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mdlGlobal.appPath = sOldAppPath
+        mdlGlobal.cablist = Nothing
+        Directory.Delete(sDir, True)
+    End Sub
+
+    <Fact>
+    Public Sub QuotedCsvPiecesLoseTheirQuotesAndUnquotedOnesAreTrimmed()
+        Dim sValues() As String = Nothing
+        Assert.Equal(1, mdlFunctions.GetCSVValuesInArray("""John"",""Doe"",42", sValues, ""))
+        Assert.Equal(New String() {"John", "Doe", "42"}, sValues)
+        Assert.Equal(1, mdlFunctions.GetCSVValuesInArray(" a , b ,c ", sValues, ""))
+        Assert.Equal(New String() {"a", "b", "c"}, sValues)
+    End Sub
+
+    <Fact>
+    Public Sub NamesWithReservedCharactersAreRejected()
+        Assert.True(mdlFunctions.ValidateText("Invoice 2020-11"))
+        Assert.False(mdlFunctions.ValidateText("a/b"))
+        Assert.False(mdlFunctions.ValidateText("x&y"))
+    End Sub
+End Class
