@@ -239,11 +239,9 @@ Partial Public Class frmCSVImport
             If System.IO.File.Exists(TxtCSVPath) = True Then
 
                 Ext = TxtCSVPath.Substring(TxtCSVPath.LastIndexOf(".") + 1)
-                ' This takes the file name without its folder or extension. The -2 skips the
-                ' backslash and the dot. For example, "C:\scan\doc1.tif" has length 16, its last
-                ' backslash at 7 and extension "tif", so the result is Substring(8, 16-7-3-2) =
-                ' "doc1".
-                TifFileName = TxtCSVPath.Substring(TxtCSVPath.LastIndexOf("\") + 1, TxtCSVPath.Length - TxtCSVPath.LastIndexOf("\") - Ext.Length - 2)
+                ' This takes the file name without its folder or extension: "C:\scan\doc1.tif"
+                ' gives "doc1".
+                TifFileName = IO.Path.GetFileNameWithoutExtension(TxtCSVPath)
                 ' Only the extension "TIF", in any case, gets a page count. For any other file,
                 ' IsValidTiffFile and TiffPages keep the values the caller passed in.
                 If Ext.ToUpper = "TIF" Then

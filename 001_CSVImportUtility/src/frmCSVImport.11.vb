@@ -186,10 +186,9 @@ Partial Public Class frmCSVImport
                 Exit Sub
             End If
 
-            ' Takes the file name without folder or extension. For "C:\data\records.csv" the last
-            ' "\" is at 7, the length is 19 and the extension is 3 long, so it reads 19-7-3-2 = 7
-            ' characters from 8, giving "records".
-            csvFileName = inputFilepath.Substring(inputFilepath.LastIndexOf("\") + 1, inputFilepath.Length - inputFilepath.LastIndexOf("\") - Extension.Length - 2)
+            ' Takes the file name without folder or extension: "C:\data\records.csv" gives
+            ' "records".
+            csvFileName = IO.Path.GetFileNameWithoutExtension(inputFilepath)
             ' The sync file must be in appPath and named after the CSV, so a CSV moved or renamed
             ' since the import finds no sync file.
             SyncFile = appPath & "\" & csvFileName & "_Sync.CSV"

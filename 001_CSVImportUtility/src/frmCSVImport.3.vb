@@ -40,11 +40,9 @@ Partial Public Class frmCSVImport
                             ' EndsWith here is case-sensitive, so a mapping file saved as ".XML"
                             ' is not listed.
                             If mapfileNames(m).EndsWith(".xml") Then
-                                ' Takes the text between the last backslash and the last dot, so
-                                ' "C:\App\ImportDocument\Invoices.xml" gives "Invoices". A name
-                                ' with no dot after the last backslash cannot reach here because
-                                ' of the ".xml" check above.
-                                cboMappingList.Items.Add(mapfileNames(m).Substring(mapfileNames(m).LastIndexOf("\") + 1, mapfileNames(m).LastIndexOf(".") - mapfileNames(m).LastIndexOf("\") - 1))
+                                ' The file name without folder or extension, so
+                                ' "C:\App\ImportDocument\Invoices.xml" gives "Invoices".
+                                cboMappingList.Items.Add(IO.Path.GetFileNameWithoutExtension(mapfileNames(m)))
                             End If
                         Next
                     End If
@@ -89,7 +87,7 @@ Partial Public Class frmCSVImport
                             If mapfileNames(m).EndsWith(".xml") Then
                                 ' Same name extraction as the import list, but read from the
                                 ' UpdateDocument folder.
-                                cboMappingList.Items.Add(mapfileNames(m).Substring(mapfileNames(m).LastIndexOf("\") + 1, mapfileNames(m).LastIndexOf(".") - mapfileNames(m).LastIndexOf("\") - 1))
+                                cboMappingList.Items.Add(IO.Path.GetFileNameWithoutExtension(mapfileNames(m)))
                             End If
                         Next
                     End If
@@ -140,7 +138,7 @@ Partial Public Class frmCSVImport
                         For m = 0 To UBound(mapfileNames)
                             If mapfileNames(m).EndsWith(".xml") Then
                                 ' Same name extraction, read from the BulkUserCreation folder.
-                                cboMappingList.Items.Add(mapfileNames(m).Substring(mapfileNames(m).LastIndexOf("\") + 1, mapfileNames(m).LastIndexOf(".") - mapfileNames(m).LastIndexOf("\") - 1))
+                                cboMappingList.Items.Add(IO.Path.GetFileNameWithoutExtension(mapfileNames(m)))
                             End If
                         Next
                     End If

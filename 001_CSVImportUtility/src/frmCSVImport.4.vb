@@ -49,10 +49,8 @@ Partial Public Class frmCSVImport
                 End If
                 ' For "C:\in\list.csv", Ext is "csv".
                 Ext = sFileName.Substring(sFileName.LastIndexOf(".") + 1)
-                ' The length is the distance between the last "\" and the last ".", minus 1. For
-                ' "C:\in\list.csv" that is 10 - 5 - 1 = 4, giving "list". With no "\" the start is
-                ' 0.
-                sFileNameWoExt = sFileName.Substring(sFileName.LastIndexOf("\") + 1, sFileName.LastIndexOf(".") - sFileName.LastIndexOf("\") - 1)
+                ' The file name without folder or extension: "C:\in\list.csv" gives "list".
+                sFileNameWoExt = IO.Path.GetFileNameWithoutExtension(sFileName)
                 ImportDocumentThroughCSV(sRootFolderPath, sRootFolderId, sFileNameWoExt)
             ElseIf RBtnImportExp.Checked = True Then
                 sFileName = Trim(txtbxExp.Text)

@@ -71,12 +71,11 @@ Partial Public Class frmCSVImport
                 udtDocument.Doctype = FetchDataFromArrayString(sSectionData, "Type", o)
                 strFileSrcPath = FetchDataFromArrayString(sSectionData, "DocumentPath", o)
                 ' DocumentPath is relative to the metadata file's folder. For example,
-                ' "C:\In\meta.txt" with "scan\a.tif" gives "C:\In\scan\a.tif". With no backslash
-                ' in the file name, the path is used as given.
-                strFileSrcPath = sFileName.Substring(0, sFileName.LastIndexOf("\") + 1) & strFileSrcPath
+                ' "C:\In\meta.txt" with "scan\a.tif" gives "C:\In/scan\a.tif".
+                strFileSrcPath = IO.Path.GetDirectoryName(sFileName) & "/" & strFileSrcPath
                 ' A document whose resolved path falls outside the metadata folder is skipped
                 ' without counting or logging.
-                If Not IsPathInsideFolder(sFileName.Substring(0, sFileName.LastIndexOf("\") + 1), strFileSrcPath) Then
+                If Not IsPathInsideFolder(IO.Path.GetDirectoryName(sFileName) & "/", strFileSrcPath) Then
                     Continue For
                 End If
                 k = Val(FetchDataFromArrayString(sSectionData, "PageCount", o))

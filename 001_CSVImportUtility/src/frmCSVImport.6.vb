@@ -44,10 +44,9 @@ Partial Public Class frmCSVImport
                 Exit Function
             End If
 
-            ' Strips folder and extension; the -2 drops the backslash and the dot. Example:
-            ' "C:\data\docs.csv" has length 16, last "\" at 7 and ext "csv", so Substring(8,
-            ' 16-7-3-2=4) gives "docs" and the result file is appPath\docs_Sync.CSV.
-            SuccessFilePath = strFilePath.Substring(strFilePath.LastIndexOf("\") + 1, strFilePath.Length - strFilePath.LastIndexOf("\") - strFileExt.Length - 2)
+            ' Strips folder and extension: "C:\data\docs.csv" gives "docs" and the result file
+            ' is appPath\docs_Sync.CSV.
+            SuccessFilePath = IO.Path.GetFileNameWithoutExtension(strFilePath)
             SuccessFilePath = appPath & "\" & SuccessFilePath & "_Sync.CSV"
 
             If RBtnImport.Checked = True Then

@@ -29,10 +29,8 @@ Partial Public Class frmCSVImport
             Dim valid As Boolean = documentFilePathValidation(sfileName)
             If valid Then
                 sDocType = sfileName.Substring(sfileName.LastIndexOf(".") + 1)
-                ' Takes the text between the last backslash and the extension; the -2 covers the
-                ' backslash and the dot. For "C:\in\scan.tif", 14 - 5 - 3 - 2 = 4 characters from
-                ' index 6 give "scan".
-                sdocFilename = sfileName.Substring(sfileName.LastIndexOf("\") + 1, sfileName.Length - (sfileName.LastIndexOf("\")) - (sDocType.Length) - 2)
+                ' The file name without folder or extension: "C:\in\scan.tif" gives "scan".
+                sdocFilename = IO.Path.GetFileNameWithoutExtension(sfileName)
                 recDocument.DocName = sdocFilename
                 recDocument.Doctype = sDocType
 
@@ -242,7 +240,7 @@ Partial Public Class frmCSVImport
             If (aryTif.XResolutionInches > xres_tiff) Then
 
                 'copy the Tiff file into Temp directory
-                sTempFile = appPath & "\" & sFileName.Substring(sFileName.LastIndexOf("\") + 1, sFileName.Length - (sFileName.LastIndexOf("\") + 1))
+                sTempFile = appPath & "/" & IO.Path.GetFileName(sFileName)
                 If Not File.Exists(sTempFile) Then
                     File.Copy(sFileName, sTempFile)
                 End If
@@ -531,7 +529,7 @@ Partial Public Class frmCSVImport
             End If
 
             sFileExt = sImageFile.Substring(sImageFile.LastIndexOf(".") + 1)
-            sFileName = sImageFile.Substring(sImageFile.LastIndexOf("\") + 1, sImageFile.Length - (sImageFile.LastIndexOf("\")) - (sFileExt.Length) - 2)
+            sFileName = IO.Path.GetFileNameWithoutExtension(sImageFile)
 
             ' Gets the document Type of the image file.
             'Checks whether the Format is supported or not

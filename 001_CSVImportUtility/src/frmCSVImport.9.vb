@@ -208,10 +208,9 @@ Partial Public Class frmCSVImport
             End If
 
             extn = UploadCSVPath.Substring(UploadCSVPath.LastIndexOf(".") + 1)
-            ' This takes the text between the last "\" and the last ".", e.g. "C:\data\batch.csv"
-            ' gives "batch", and the log becomes "batch_ValStatus.log". A path with no "." gives a
-            ' negative length and throws into the Catch.
-            DataCSVFileName = UploadCSVPath.Substring((UploadCSVPath.LastIndexOf("\") + 1), (UploadCSVPath.LastIndexOf(".") - UploadCSVPath.LastIndexOf("\") - 1))
+            ' The file name without folder or extension, e.g. "C:\data\batch.csv" gives "batch",
+            ' and the log becomes "batch_ValStatus.log".
+            DataCSVFileName = IO.Path.GetFileNameWithoutExtension(UploadCSVPath)
 
 
             logFileName = DataCSVFileName + "_ValStatus.log"

@@ -24,7 +24,6 @@ Public Module mdlDataStructure
 
     Public Structure TagCabinet
         Dim CabinetName As String
-        Dim ImageVolumeIndex As Integer
     End Structure
 
     Public Structure TagUserList
@@ -46,7 +45,6 @@ Public Module mdlDataStructure
 
     Public Structure TagGroupAccess
         Dim GroupIndex As Integer
-        Dim GroupName As String
     End Structure
 
     Public Structure TagDataDef

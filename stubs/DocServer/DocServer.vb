@@ -554,8 +554,8 @@ Module DocServer
         If item Is Nothing Then Return Fail(opt, ST_FAIL, If(isDoc, "Document", "Folder") & " not found.")
         Dim newName = V(req, If(isDoc, "DocumentName", "FolderName"))
         If newName <> "" AndAlso newName <> item.Name Then
+            If Not isDoc AndAlso (item.Id = 0 OrElse newName.IndexOfAny({"/"c, "\"c}) >= 0) Then Return Fail(opt, ST_FAIL, "Invalid folder name '" & newName & "'.")
             Dim clash = If(isDoc, s.Cab.Docs.Values.Any(Function(d) d.FolderId = CType(item, Doc).FolderId AndAlso d.Id <> item.Id AndAlso Cabinet.SameName(d.Name, newName)),
-                           item.Id = 0 OrElse newName.IndexOfAny({"/"c, "\"c}) >= 0 OrElse
                            s.Cab.Children(CType(item, Folder).ParentId).Any(Function(f) f.Id <> item.Id AndAlso Cabinet.SameName(f.Name, newName)))
             If clash Then Return Fail(opt, ST_DUPLICATE, MSG_DUPLICATE)
         End If
