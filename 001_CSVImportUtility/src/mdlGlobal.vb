@@ -126,7 +126,7 @@ Module mdlGlobal
     Public Declare Function NGIMAPEP_ConvertDIBToGray4 Lib "imgap32.dll" Alias "_NGIMAPEP_ConvertDIBToGray4@8" (ByVal hInDib As Integer, ByRef hOutDib As Integer) As Integer
 
     'To convert DIB of any type to Gray 256 level(8 bits/pixel) depth.
-    Public Declare Function NGIMAPEN_ConvertDIBToGray8 Lib "imgap32" Alias "_NGIMAPEN_ConvertDIBToGray8@8" (ByVal hInDib As Integer, ByVal hOutDib As Integer) As Integer
+    Public Declare Function NGIMAPEN_ConvertDIBToGray8 Lib "imgap32" Alias "_NGIMAPEN_ConvertDIBToGray8@8" (ByVal hInDib As Integer, ByRef hOutDib As Integer) As Integer
 
     'TO convert any to Color 8 gray(8bits/pixel) depth
     Public Declare Function NGIMAPEN_ConvertDIBToColor8 Lib "imgap32" Alias "_NGIMAPEN_ConvertDIBToColor8@8" (ByVal hInDib As Integer, ByRef hOutDib As Integer) As Integer

@@ -23,7 +23,7 @@ typedef struct {
     int w, h, bpp, stride;
     int ncol;
     rgb_t pal[256];
-    int xppm, yppm; /* pixels per metre, 0 when unknown */
+    double xdpi, ydpi; /* dots per inch, 0 when unknown */
     unsigned char *bits;
 } dib_t;
 

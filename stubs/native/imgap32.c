@@ -43,8 +43,8 @@ EXPORT int NGIMAPDB_GetDIBInfo(int hdib, bmih_t *bi)
     bi->biPlanes = 1;
     bi->biBitCount = (int16_t)d->bpp;
     bi->biSizeImage = (d->w * d->bpp + 31) / 32 * 4 * d->h;
-    bi->biXPelsPerMeter = d->xppm;
-    bi->biYPelsPerMeter = d->yppm;
+    bi->biXPelsPerMeter = (int32_t)lround(d->xdpi * PPM_PER_DPI);
+    bi->biYPelsPerMeter = (int32_t)lround(d->ydpi * PPM_PER_DPI);
     bi->biClrUsed = d->bpp <= 8 ? d->ncol : 0;
     return OK;
 }
@@ -63,15 +63,15 @@ EXPORT int NGIMAPRS_ResizeDIB(int hdib, float rx, float ry, int type, int *out)
     if (bad_out(out) || !(rx > 0) || !(ry > 0))
         return ERR_ARG;
     s = e->dib;
-    w = s->xppm > 0 ? (int)lround(s->w * rx * PPM_PER_DPI / s->xppm) : s->w;
-    h = s->yppm > 0 ? (int)lround(s->h * ry * PPM_PER_DPI / s->yppm) : s->h;
+    w = s->xdpi > 0 ? (int)lround(s->w * rx / s->xdpi) : s->w;
+    h = s->ydpi > 0 ? (int)lround(s->h * ry / s->ydpi) : s->h;
     d = dib_new(w > 0 ? w : 1, h > 0 ? h : 1, s->bpp);
     if (!d)
         return ERR_MEM;
     d->ncol = s->ncol;
     memcpy(d->pal, s->pal, sizeof d->pal);
-    d->xppm = (int)lround(rx * PPM_PER_DPI);
-    d->yppm = (int)lround(ry * PPM_PER_DPI);
+    d->xdpi = rx;
+    d->ydpi = ry;
     for (y = 0; y < d->h; y++) {
         int sy = (int)((y + 0.5) * s->h / d->h);
         for (x = 0; x < d->w; x++) {
@@ -122,8 +122,8 @@ static int convert(int hin, int *out, int to)
     d = dib_new(s->w, s->h, bpp[to]);
     if (!d)
         return ERR_MEM;
-    d->xppm = s->xppm;
-    d->yppm = s->yppm;
+    d->xdpi = s->xdpi;
+    d->ydpi = s->ydpi;
     if (to == TO_BW || to == TO_GRAY4 || to == TO_GRAY8) {
         d->ncol = 1 << d->bpp;
         for (i = 0; i < d->ncol; i++)

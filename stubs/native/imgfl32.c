@@ -19,14 +19,14 @@ __attribute__((constructor)) static void quiet(void) { TIFFSetWarningHandler(NUL
 
 /* ---- TIFF pages ---- */
 
-static int dpi_of(TIFF *t, ttag_t tag)
+static double dpi_of(TIFF *t, ttag_t tag)
 {
     float r = 0;
     uint16_t unit = RESUNIT_INCH;
     if (!TIFFGetField(t, tag, &r) || r <= 0)
         return 0;
     TIFFGetFieldDefaulted(t, TIFFTAG_RESOLUTIONUNIT, &unit);
-    return (int)(unit == RESUNIT_CENTIMETER ? r * 2.54 + 0.5 : r + 0.5);
+    return unit == RESUNIT_CENTIMETER ? r * 2.54 : r;
 }
 
 static void props_of(TIFF *t, tif6props_t *p)
@@ -42,8 +42,8 @@ static void props_of(TIFF *t, tif6props_t *p)
     memset(p, 0, sizeof *p);
     p->ImageWidth = (int)w;
     p->ImageHeight = (int)h;
-    p->XResolutionInches = dpi_of(t, TIFFTAG_XRESOLUTION);
-    p->YResolutionInches = dpi_of(t, TIFFTAG_YRESOLUTION);
+    p->XResolutionInches = (int)(dpi_of(t, TIFFTAG_XRESOLUTION) + 0.5);
+    p->YResolutionInches = (int)(dpi_of(t, TIFFTAG_YRESOLUTION) + 0.5);
     p->BitCount = bps * spp;
     p->CompressionScheme = comp == COMPRESSION_JPEG ? 6 : comp; /* 6 names JPEG for StoreTif6 */
     p->PhotometricInterpretation = photo;
@@ -136,8 +136,8 @@ static dib_t *read_page(TIFF *t)
             }
         free(px);
     }
-    d->xppm = (int)(dpi_of(t, TIFFTAG_XRESOLUTION) * PPM_PER_DPI + 0.5);
-    d->yppm = (int)(dpi_of(t, TIFFTAG_YRESOLUTION) * PPM_PER_DPI + 0.5);
+    d->xdpi = dpi_of(t, TIFFTAG_XRESOLUTION);
+    d->ydpi = dpi_of(t, TIFFTAG_YRESOLUTION);
     return d;
 }
 
@@ -218,8 +218,8 @@ static int write_page(TIFF *t, const dib_t *d, int scheme, int quality, int sub)
         TIFFSetField(t, TIFFTAG_COLORMAP, cm[0], cm[1], cm[2]);
     }
     /* A page whose resolution is unknown gets 72 dpi, what TIFF readers assume when the tag is missing. */
-    TIFFSetField(t, TIFFTAG_XRESOLUTION, (float)(d->xppm > 0 ? d->xppm / PPM_PER_DPI : 72.0));
-    TIFFSetField(t, TIFFTAG_YRESOLUTION, (float)(d->yppm > 0 ? d->yppm / PPM_PER_DPI : 72.0));
+    TIFFSetField(t, TIFFTAG_XRESOLUTION, (float)(d->xdpi > 0 ? d->xdpi : 72.0));
+    TIFFSetField(t, TIFFTAG_YRESOLUTION, (float)(d->ydpi > 0 ? d->ydpi : 72.0));
     TIFFSetField(t, TIFFTAG_RESOLUTIONUNIT, RESUNIT_INCH);
     TIFFSetField(t, TIFFTAG_ROWSPERSTRIP, TIFFDefaultStripSize(t, 0));
     row = malloc((size_t)d->stride);
@@ -510,7 +510,8 @@ static int32_t s32le(const unsigned char *b) { return (int32_t)(b[0] | b[1] << 8
 
 static int load(const char *fname, int *hdib, const char *magic, int mlen, int frame)
 {
-    int len = 0, w, h, n, z = 1, pal = 0, xppm = 0, yppm = 0;
+    int len = 0, w, h, n, z = 1, pal = 0;
+    double xdpi = 0, ydpi = 0;
     unsigned char *buf, *px;
     dib_t *d;
     if (bad_out(hdib))
@@ -540,13 +541,13 @@ static int load(const char *fname, int *hdib, const char *magic, int mlen, int f
         if (magic[0] == 'B') { /* BMP: palette when 8 bits or fewer; resolution from the header */
             pal = (buf[28] | buf[29] << 8) <= 8;
             if (len >= 46 && s32le(buf + 14) >= 40) {
-                xppm = s32le(buf + 38);
-                yppm = s32le(buf + 42);
+                xdpi = s32le(buf + 38) / PPM_PER_DPI;
+                ydpi = s32le(buf + 42) / PPM_PER_DPI;
             }
         } else if (len >= 18 && u16be(buf + 2) == 0xFFE0 && memcmp(buf + 6, "JFIF", 5) == 0 && buf[13]) {
-            double k = buf[13] == 1 ? PPM_PER_DPI : 100.0; /* JFIF density in dots per inch or per cm */
-            xppm = (int)(u16be(buf + 14) * k + 0.5);
-            yppm = (int)(u16be(buf + 16) * k + 0.5);
+            double k = buf[13] == 1 ? 1 : 2.54; /* JFIF density in dots per inch or per cm */
+            xdpi = u16be(buf + 14) * k;
+            ydpi = u16be(buf + 16) * k;
         }
     }
     free(buf);
@@ -555,8 +556,8 @@ static int load(const char *fname, int *hdib, const char *magic, int mlen, int f
     d = from_pixels(px + (size_t)(frame - 1) * w * h * n, w, h, n, pal);
     stbi_image_free(px);
     if (d) {
-        d->xppm = xppm > 0 ? xppm : 0;
-        d->yppm = yppm > 0 ? yppm : 0;
+        d->xdpi = xdpi > 0 ? xdpi : 0;
+        d->ydpi = ydpi > 0 ? ydpi : 0;
     }
     return new_dib_handle(d, hdib);
 }
