@@ -247,9 +247,6 @@ Public Class BackendCalls
                 Return Nothing
             End If
             udtFolderData = XmlGenerator.clsxml.ParseGetFolderListXML(sResult, sErrdescription, status, NoOfRecordFteched, TotalNoOFRecords)
-            ' status is overwritten with 1 after any parsed response, whatever value
-            ' ParseGetFolderListXML stored in it.
-            status = 1
             Return udtFolderData
 
         Catch ex As Exception
@@ -635,6 +632,7 @@ Public Class BackendCalls
             iStatus = -1
             Return iStatus
         End Try
+        Return iStatus
     End Function
 
     Public Function GetDocumentProp(ByRef sErrdescription As String, ByVal DocumentIndex As Integer, ByRef Status As Integer) As mdlDataStructure.TagDocument
@@ -764,6 +762,10 @@ Public Class BackendCalls
             xmlstr = XmlGenerator.clsxml.GenerateXMLDeleteDocument(CabinetName, sDocID, VolId)
             Dim sResult As String
             sResult = XmlGenerator.clsxml.ProcessRequest(xmlstr, sServerAddress, sPort)
+            If (sResult = "") Then
+                ErrDescription = My.Resources.str1001
+                Return -1
+            End If
             iReturnValue = XmlGenerator.clsxml.ParseDeleteDocument(sResult, ErrDescription)
             iStatus = iReturnValue
         Catch ex As Exception

@@ -1444,7 +1444,7 @@ Public Class XmlGenerator
     End Function
 
     'Code to parse XML for Get Document Property API
-    Friend Function ParseGetDocumentPropXML(ByVal xmlstr As String, ByVal sErrDescription As String, ByRef Status As Integer) As mdlDataStructure.TagDocument
+    Friend Function ParseGetDocumentPropXML(ByVal xmlstr As String, ByRef sErrDescription As String, ByRef Status As Integer) As mdlDataStructure.TagDocument
         Dim udtDocument As mdlDataStructure.TagDocument
         Dim indexcount As Integer = 0
         Dim stringread As New System.IO.StringReader(xmlstr)
@@ -1489,7 +1489,7 @@ Public Class XmlGenerator
                         Case "VersionFlag"
                             udtDocument.VersioningFlag = reader.ReadString()
                         Case "DocumentVersionNo"
-                            udtDocument.NoOfPages = CInt(CSng(reader.ReadString()))
+                            udtDocument.VersionNo = CSng(reader.ReadString())
                         Case "Owner"
                             udtDocument.OwnerName = reader.ReadString()
                         Case "IndexName"
@@ -1692,7 +1692,7 @@ Public Class XmlGenerator
             xmlwriter.WriteElementString("Option", "NGOAddDocument")
             xmlwriter.WriteElementString("CabinetName", glbCabinetName)
             xmlwriter.WriteElementString("UserDBId", UserDBID)
-            xmlwriter.WriteString("Document")
+            xmlwriter.WriteStartElement("Document")
             xmlwriter.WriteElementString("AccessType", DocProp.Accesstype)
             xmlwriter.WriteElementString("DocumentName", DocProp.DocName)
             xmlwriter.WriteElementString("Name", DocProp.DocName)
@@ -1707,7 +1707,7 @@ Public Class XmlGenerator
             xmlwriter.WriteElementString("ISIndex", ISIndex)
 
 
-            xmlwriter.WriteString("Document")
+            xmlwriter.WriteEndElement()
             xmlwriter.WriteEndDocument()
             xmlwriter.Flush()
             xmlwriter.Close()
@@ -2027,8 +2027,8 @@ Public Class XmlGenerator
                         xmlwriter.WriteEndElement()
                     Next
 
-                    xmlwriter.WriteEndElement()
                 End If
+                xmlwriter.WriteEndElement()
             End If
             strImageIndex = udtDocument.ISIndex
             xmlwriter.WriteElementString("DocumentName", udtDocument.DocName)
@@ -2140,8 +2140,8 @@ Public Class XmlGenerator
                         xmlwriter.WriteEndElement()
                     Next
 
-                    xmlwriter.WriteEndElement()
                 End If
+                xmlwriter.WriteEndElement()
             End If
             strImageIndex = udtDocument.ISIndex
             xmlwriter.WriteElementString("DocumentName", udtDocument.DocName)

@@ -35,4 +35,21 @@ Public Class MappingAndCabinetFileTests
         Assert.False(mdlFunctions.ValidateText("a/b"))
         Assert.False(mdlFunctions.ValidateText("x&y"))
     End Sub
+
+    <Fact>
+    Public Sub NumbersWithCommasOrOutsideInt32AreNotStrictlyNumeric()
+        Assert.True(mdlFunctions.IsStrictlyNumeric(" 42 "))
+        Assert.False(mdlFunctions.IsStrictlyNumeric("1,000"))
+        Assert.False(mdlFunctions.IsStrictlyNumeric("2147483648"))
+        Assert.False(mdlFunctions.IsStrictlyNumeric("abc"))
+    End Sub
+
+    <Fact>
+    Public Sub HeaderIsTheFirstNonEmptyLineAndAnEmptyFileHasNone()
+        Dim sFile As String = Path.Combine(sDir, "h.csv")
+        File.WriteAllText(sFile, vbCrLf & "Path, Name ,Folder" & vbCrLf & "a,b,c")
+        Assert.Equal(New String() {"Path", "Name", "Folder"}, mdlFunctions.ReadValuesFromFile(sFile))
+        File.WriteAllText(sFile, vbCrLf & vbCrLf)
+        Assert.Null(mdlFunctions.ReadValuesFromFile(sFile))
+    End Sub
 End Class
