@@ -34,13 +34,13 @@ Public Class frmConnect
                         Me.Close()
                         Exit Sub
                     End If
-                    ' A failed retry reports sErrdescription and leaves the dialog open; for -1
-                    ' the stored user DB id is also discarded.
+                    ' A failed retry reports the server's error text (CabName) and leaves the dialog
+                    ' open; for -1 the stored user DB id is also discarded.
                     If lRet <> 0 And lRet <> -1 Then
-                        MessageBox.Show(sErrdescription, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(CabName, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     ElseIf lRet = -1 Then
                         UserDBID = ""
-                        MessageBox.Show(sErrdescription, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(CabName, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 ElseIf lRet = -50127 Or lRet = 101 Or lRet = -50003 Or lRet = -1 Or lRet = -50208 Or lRet = -50006 Or lRet = -50010 Or lRet = -50125 Or lRet = -50110 Or lRet = -50141 Then
                     MessageBox.Show(CabName, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)

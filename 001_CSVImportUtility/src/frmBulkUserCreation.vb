@@ -60,6 +60,7 @@ Public Class frmBulkUserCreation
                     cboPasswdExpiresIn.SelectedIndex = linkuserinfo.PasswordExpiresInFrom + 1
                     cboPasswordNverExpires.SelectedIndex = linkuserinfo.PasswordNeverExpiresFrom + 1
                     cboPersonalName.SelectedIndex = linkuserinfo.PersonalNameFrom + 1
+                    chkDomainUser.Checked = (linkuserinfo.ISDomainUser = "True")
 
 
                 End If

@@ -184,10 +184,7 @@ Partial Public Class frmCSVImport
 
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
-            ' In VB, CInt(True) is -1 and CInt(False) is 0, so after an exception this returns -1
-            ' if a row error was already logged before the failure, and 0 otherwise. It never
-            ' returns 1 here.
-            Return CInt(iRetVal = -1)
+            Return -1
         End Try
     End Function
 
@@ -422,8 +419,6 @@ Partial Public Class frmCSVImport
         Catch ex As Exception
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
-            ' In VB, CInt(True) is -1 and CInt(False) is 0, so after an exception this returns -1
-            ' if an error was already logged for the row, and 0 otherwise.
             Return CInt(iRetVal = -1)
         End Try
     End Function

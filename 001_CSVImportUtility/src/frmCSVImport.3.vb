@@ -239,6 +239,10 @@ Partial Public Class frmCSVImport
                     cablist(indextoremove).SiteId = cablist(m).SiteId
                     indextoremove = indextoremove + 1
                 Next
+            End If
+            ' The last slot is now a copy or the removed entry: drop it.
+            If UBound(cablist) > 0 Then
+                ReDim Preserve cablist(UBound(cablist) - 1)
             Else
                 cablist = Nothing
             End If

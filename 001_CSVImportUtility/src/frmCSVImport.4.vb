@@ -123,9 +123,9 @@ Partial Public Class frmCSVImport
             Ext = inputfile.Substring(inputfile.LastIndexOf(".") + 1)
             objStreamReader = New StreamReader(inputfile)
             vSearch = objStreamReader.ReadLine()
-            ' The log sits next to the input, e.g. "C:\x\data.exp" logs to
-            ' "C:\x\data_EXPSTATUS.log".
-            WriteCSVLog("Started Importing Exp file", inputfile.Substring(0, inputfile.LastIndexOf(".")) & "_EXPSTATUS.log")
+            ' The log is named after the input, e.g. "C:\x\data.exp" logs to
+            ' "LOGS\data_EXPSTATUS.log".
+            WriteCSVLog("Started Importing Exp file", Path.GetFileNameWithoutExtension(inputfile) & "_EXPSTATUS")
             ' The first line must contain the marker text anywhere, compared without regard to
             ' case.
             If InStr(1, Trim(vSearch), "TALDEVO OFFICE EXPORT", CompareMethod.Text) > 0 Then
@@ -151,7 +151,7 @@ Partial Public Class frmCSVImport
                         vMsg = NGCreateDocument(vNoDocs, sRootFolderId, inputfile, vDataField, "", "", sTmp, "")
                         sbuf = My.Resources.str016 & Now
                         WriteLog(sbuf)
-                        If vMsg <> 0 Then
+                        If vMsg <> 1 Then
                             MessageBox.Show("While importing following error occured for %s.", My.Resources.str012, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Me.Close()
                             Exit Function
@@ -167,13 +167,13 @@ Partial Public Class frmCSVImport
                             ' An empty FolderName falls back to "New Folder".
                             sFolderName = "New Folder"
                         End If
-                        WriteCSVLog("Exporting Folder " & sFolderName, inputfile.Substring(0, inputfile.LastIndexOf(".")) & "_EXPSTATUS.log")
+                        WriteCSVLog("Exporting Folder " & sFolderName, Path.GetFileNameWithoutExtension(inputfile) & "_EXPSTATUS")
                         NoFieldsFld = Val(GetItem("NoFields", Data_Field))
-                        WriteCSVLog("Number of Fields in Folder " & sFolderName & " = " & NoFieldsFld, inputfile.Substring(0, inputfile.LastIndexOf(".")) & "_EXPSTATUS.log")
+                        WriteCSVLog("Number of Fields in Folder " & sFolderName & " = " & NoFieldsFld, Path.GetFileNameWithoutExtension(inputfile) & "_EXPSTATUS")
                         NoDocsFld = Val(GetItem("NoOfDocuments", Data_Field))
-                        WriteCSVLog("Number of Documents in Folder " & sFolderName & " = " & NoDocsFld, inputfile.Substring(0, inputfile.LastIndexOf(".")) & "_EXPSTATUS.log")
+                        WriteCSVLog("Number of Documents in Folder " & sFolderName & " = " & NoDocsFld, Path.GetFileNameWithoutExtension(inputfile) & "_EXPSTATUS")
                         sFolderDataClass = GetItem("DataDefName", Data_Field)
-                        WriteCSVLog("Name of dataclass for  Folder " & sFolderName & " = " & sFolderDataClass, inputfile.Substring(0, inputfile.LastIndexOf(".")) & "_EXPSTATUS.log")
+                        WriteCSVLog("Name of dataclass for  Folder " & sFolderName & " = " & sFolderDataClass, Path.GetFileNameWithoutExtension(inputfile) & "_EXPSTATUS")
                         ' Only the drive root of the input file is passed on, e.g. "C:\".
                         MyPath = System.IO.Path.GetPathRoot(inputfile)
                         sbuf = ""
@@ -241,9 +241,7 @@ Partial Public Class frmCSVImport
         On Error GoTo lImportErr
         iRetVal = ReadINISection("Export", sFileName, Data_Field)
         If iRetVal = 1 Then
-            ' Takes the sixth line of the Export section by position, using the text after its
-            ' first "=".
-            ClsStr = Trim(Mid(Data_Field(5), InStr(1, Data_Field(5), "=", CompareMethod.Text) + 1))
+            ClsStr = Trim(FetchDataFromArrayString(Data_Field, "FolderComment", iStatus))
             If Trim(ClsStr) = "" Then
                 ClsStr = Chr(181)
             End If
@@ -301,7 +299,7 @@ setindexid:
         ' A folder with documents is created through NGCreateDocument. One without documents is
         ' created directly, and only when it has fields.
         If lNoDocs > 0 Then
-            iRetVal = NGCreateDocument(lNoDocs, 0, sFileName, oDDef, sDataDefName, sFolderName, sTmp, "")
+            iRetVal = NGCreateDocument(lNoDocs, lFolderId, sFileName, oDDef, sDataDefName, sFolderName, sTmp, "")
             If iRetVal <> 1 Then
                 sErrDesc = sTmp
                 sOutErrDesc = My.Resources.str020 & sFolderName & " Error=" & sErrDesc
@@ -328,7 +326,7 @@ setindexid:
                         lNoDocs2 = Val(FetchDataFromArrayString(Names, "NoOfDocuments", iStatus))
                         lNoFld2 = Val(FetchDataFromArrayString(Names, "NoFields", iStatus))
                         sDataDef = FetchDataFromArrayString(Names, "DataDefName", iStatus)
-                        iiStat = NGImportFolderSingle(sFolderName & "/" & sSubFolderName, lNoFld2, lNoDocs2, sFileName, sDataDef, lNoFld2, lInFolder, sdir, sSectionTag, sTmp)
+                        iiStat = NGImportFolderSingle(sFolderName & "/" & sSubFolderName, lNoFld2, lNoDocs2, sFileName, sDataDef, lNoFld2, lFolderId, sdir, sSectionTag, sTmp)
                         ' A failed subfolder asks the user. No stops with -1 and hands back this
                         ' folder's error text; Yes moves on to the next subfolder.
                         If iiStat <> 1 Then
@@ -425,13 +423,19 @@ lImportErr:
             On Error GoTo setindexid
             For iIndex = 0 To UBound(RsPropDDef)
                 oDDef(iIndex).IndexId = CInt(Index_Hashtable(oDDef(iIndex).Name))
-
+                AryIndexes(iIndex).lIndexId = oDDef(iIndex).IndexId
+                AryIndexes(iIndex).sClassType = oDDef(iIndex).type
+                AryIndexes(iIndex).sIndexName = oDDef(iIndex).Name
+                AryIndexes(iIndex).iIndexLength = oDDef(iIndex).Length
+                If AryIndexes(iIndex).sClassType = "D" Then
+                    AryIndexes(iIndex).sIndexValue = ConvertDateFormat(AryIndexes(iIndex).sIndexValue, "dd/mm/yyyy")
+                End If
             Next
 setindexid:
             On Error GoTo lImportErr
         End If
         If lNoDocs > 0 Then
-            iRetVal = NGCreateDocument(lNoDocs, 0, sFileName, oDDef, sDataDefName, sFolderName, sTmp, sFileSectionTag)
+            iRetVal = NGCreateDocument(lNoDocs, lFolderId, sFileName, oDDef, sDataDefName, sFolderName, sTmp, sFileSectionTag)
             If iRetVal <> 1 Then
                 sErrDesc = sTmp
                 sOutErrDesc = "Error occured in folder =" & sFolderName & " Error=" & sErrDesc
@@ -439,7 +443,7 @@ setindexid:
         Else
             If iNoFields > 0 Then
                 'create folder
-                iRetVal = becalls.AddFolder(sFolderName, sTmp, lFolderId, lFolderIndex, lInFolder, "Y")
+                iRetVal = becalls.AddFolder(Mid(sFolderName, InStrRev(sFolderName, "/") + 1), sTmp, lFolderId, lFolderIndex, lInFolder, "Y")
                 iRetVal = becalls.AssociateDDWithFoldDoc(lFolderId, "F", lDataDefId, sTmp, AryIndexes, "")
             End If
 
@@ -452,14 +456,12 @@ setindexid:
                     sSectionTag = Mid(Data_Field(iCount), InStr(1, Data_Field(iCount), "=", CompareMethod.Text) + 1)
                     iRetVal = ReadINISection(sSectionTag & "Export", sFileName, namess)
                     If iRetVal = 1 Then
-                        sSubFolderName = Trim(Mid(namess(1), InStr(1, namess(1), "=", CompareMethod.Text) + 1))
-                        ' String to Integer conversion happens here; a non-numeric count raises an
-                        ' error and lands in lImportErr.
-                        lNoDocs2 = Trim(Mid(namess(4), InStr(1, namess(4), "=", CompareMethod.Text) + 1))
-                        lNoFld2 = Mid(namess(2), InStr(1, namess(2), "=", CompareMethod.Text) + 1)
-                        sDataDef = Mid(namess(3), InStr(1, namess(3), "=", CompareMethod.Text) + 1)
-                        ' Nested folders go under this folder's lFolderId. If this folder took the
-                        ' document branch or had no fields, lFolderId is still 0.
+                        sSubFolderName = FetchDataFromArrayString(namess, "FolderName", iStatus)
+                        lNoDocs2 = Val(FetchDataFromArrayString(namess, "NoOfDocuments", iStatus))
+                        lNoFld2 = Val(FetchDataFromArrayString(namess, "NoFields", iStatus))
+                        sDataDef = FetchDataFromArrayString(namess, "DataDefName", iStatus)
+                        ' Nested folders go under this folder's lFolderId. If this folder had
+                        ' neither documents nor fields, lFolderId is still 0.
                         iiStat = NGImportFolderSingle(sFolderName & "/" & sSubFolderName, lNoFld2, lNoDocs2, sFileName, sDataDef, lNoFld2, lFolderId, sdir, sSectionTag, sTmp)
                     End If
                 End If

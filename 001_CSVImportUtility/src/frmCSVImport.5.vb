@@ -6,10 +6,11 @@ Partial Public Class frmCSVImport
     Inherits Form
 
     'Function to Create Document adn Add to the database
-    Private Function NGCreateDocument(ByVal lNoDocs As Integer, ByVal lFolderId As Integer, ByVal sFileName As String, ByVal udtFolderDataDef() As Mirario.mdlDataStructure.TagDataDefField, ByVal sFolderDataDefName As String, ByVal sParentFolder As String, ByRef sErrDesc As String, Optional ByVal sFileSectionTag As String = "") As Integer
+    Private Function NGCreateDocument(ByVal lNoDocs As Integer, ByRef lFolderId As Integer, ByVal sFileName As String, ByVal udtFolderDataDef() As Mirario.mdlDataStructure.TagDataDefField, ByVal sFolderDataDefName As String, ByVal sParentFolder As String, ByRef sErrDesc As String, Optional ByVal sFileSectionTag As String = "") As Integer
 
         ' Reads sections Document1 to DocumentN, prefixed by sFileSectionTag, each with its own
         ' DocumentNFieldM sections. It returns 1 after the loop even if documents were skipped.
+        ' lFolderId comes back as the id of the folder the documents went to.
         On Error GoTo LogError
 
         Dim bIsFileCompressed As Boolean = False
@@ -54,7 +55,7 @@ Partial Public Class frmCSVImport
         Dim htMetaCol As Hashtable
 
         cabinetId = mdlGlobal.becalls.GetCabinetprop(sErrdescription)
-        If p < 0 Then
+        If cabinetId <= 0 Then
             NGCreateDocument = -1
             sErrDesc = sErrdescription
             Exit Function
@@ -66,9 +67,9 @@ Partial Public Class frmCSVImport
             j = ReadINISection(sFileSectionTag & "Document" & i, sFileName, sSectionData)
             If j = 1 Then
                 sGlobalKeywords = ""
-                udtDocument.DocName = FetchDataFromArrayString(sSectionData, "DocumentName", o)
+                sDocName = FetchDataFromArrayString(sSectionData, "DocumentName", o)
                 sDocPath = FetchDataFromArrayString(sSectionData, "DocumentPath", o)
-                udtDocument.Doctype = FetchDataFromArrayString(sSectionData, "Type", o)
+                sDocType = FetchDataFromArrayString(sSectionData, "Type", o)
                 strFileSrcPath = FetchDataFromArrayString(sSectionData, "DocumentPath", o)
                 ' DocumentPath is relative to the metadata file's folder. For example,
                 ' "C:\In\meta.txt" with "scan\a.tif" gives "C:\In/scan\a.tif".
@@ -79,12 +80,11 @@ Partial Public Class frmCSVImport
                     Continue For
                 End If
                 k = Val(FetchDataFromArrayString(sSectionData, "PageCount", o))
-                udtDocument.NoOfPages = k
 
                 msDataClassName = FetchDataFromArrayString(sSectionData, "DataDefName", o)
                 m = Val(FetchDataFromArrayString(sSectionData, "NoOfFields", o))
                 n = Val(FetchDataFromArrayString(sSectionData, "NoOfGlobalIndexes", o))
-                udtDocument.Comment = FetchDataFromArrayString(sSectionData, "DocumentComment", o)
+                tmpstr = FetchDataFromArrayString(sSectionData, "DocumentComment", o)
                 sKeywords = FetchDataFromArrayString(sSectionData, "AliasKeyWords", o)
                 lDocId = 0
                 ' A doubled comma escapes a comma inside a path. It is swapped for Chr(181) before
@@ -115,6 +115,7 @@ Partial Public Class frmCSVImport
                 r = 0
                 sGlobalIndexData = FetchDataFromArrayString(sSectionData, "Keywords", o)
                 htMetaCol = New Collections.Hashtable
+                Erase udtDocFieldIndex
                 If m > 0 Then
 
                     ' Both arrays take NoOfFields slots, and a missing Field section leaves its
@@ -186,13 +187,18 @@ Partial Public Class frmCSVImport
                     Next l
                 End If
 
-                ' An ISIndex of "-1" means the add failed. Upload is then skipped, but the
-                ' document is still counted below.
+                ' An ISIndex of Nothing or "-1" means the add failed. Upload is then skipped, but
+                ' the document is still counted below. Name, type, pages and comment given in the
+                ' file take the place of those taken from the stored file.
                 udtDocument = AddDocandFetchProperty(strFileSrcPath, cabinetId)
-                If udtDocument.ISIndex <> "-1" Then
+                If sDocName <> "" Then udtDocument.DocName = sDocName
+                If sDocType <> "" Then udtDocument.Doctype = sDocType
+                If k > 0 Then udtDocument.NoOfPages = k
+                udtDocument.Comment = tmpstr
+                If Not (udtDocument.ISIndex Is Nothing) And udtDocument.ISIndex <> "-1" Then
 
                     ' The root path and parent folder are joined with no separator added.
-                    lNewDocId = mdlGlobal.becalls.BulkUpload(udtDocument, sRootFolderPath & sParentFolder, udtDocIndex, udtDocFieldIndex, Mirario.mdlGlobal.sErrdescription, sFolderDataDefName, Trim(msDataClassName), "", "", "N", 0)
+                    lNewDocId = mdlGlobal.becalls.BulkUpload(udtDocument, sRootFolderPath & sParentFolder, udtDocIndex, udtDocFieldIndex, Mirario.mdlGlobal.sErrdescription, lDocId, sFolderDataDefName, Trim(msDataClassName), "", "N", lFolderId)
                     p = lNewDocId
                 End If
                 lImportedDocs += 1

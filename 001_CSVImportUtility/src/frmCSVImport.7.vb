@@ -41,6 +41,7 @@ Partial Public Class frmCSVImport
         Dim TmpArray() As String ' temporary string array used during spliting
         Dim siterate As Integer
         Dim saDataDefFieldInfoCSV() As Mirario.mdlDataStructure.TagIndex
+        Dim saAssocFields() As Mirario.mdlDataStructure.TagIndex
         Dim DataClassProp() As Mirario.mdlDataStructure.TagDataDefField
         Dim SrchString As String
         Dim SrchFolderName As String
@@ -376,6 +377,7 @@ Partial Public Class frmCSVImport
                         ' When the object already carries the target class, its current field
                         ' values are fetched and only the mapped fields are overwritten, so the
                         ' full field set is sent and unmapped fields keep their values.
+                        saAssocFields = saDataDefFieldInfoCSV
                         If AssocDDataClassID = ArrSrchDocs(indexcount).DataDefId Then
                             DocProperty = becalls.GetDocumentProp(sErrdescription, ArrSrchDocs(indexcount).DocumentId, iRetVal)
                             For indexcount1 = 0 To UBound(DocProperty.DataFields)
@@ -386,15 +388,13 @@ Partial Public Class frmCSVImport
                                     End If
                                 Next
                             Next
-                            ' saDataDefFieldInfoCSV keeps this merged list for the rest of the
-                            ' loop, so later items start from it.
-                            saDataDefFieldInfoCSV = DocProperty.DataFields
+                            saAssocFields = DocProperty.DataFields
 
                         End If
                         ' The association is sent for every match, including objects that do not
                         ' already carry the class. "D" marks the id as a document id.
                         iRetVal = becalls.AssociateDDWithFoldDoc(ArrSrchDocs(indexcount).DocumentId, "D", AssocDDataClassID, sErrdescription, _
-                                                          saDataDefFieldInfoCSV, AssocObjName)
+                                                          saAssocFields, AssocObjName)
 
 
 
@@ -417,6 +417,7 @@ Partial Public Class frmCSVImport
 
                     'Call the AssociateDDWithFoldDoc function for each of the folders
                     For indexcount = 0 To UBound(ArrSrchFolders)
+                        saAssocFields = saDataDefFieldInfoCSV
                         If AssocDDataClassID = ArrSrchFolders(indexcount).lDataDefIndex Then
                             ' "F" in the association call below marks the id as a folder. The
                             ' merge of existing field values works the same way as for documents.
@@ -429,11 +430,11 @@ Partial Public Class frmCSVImport
                                     End If
                                 Next
                             Next
-                            saDataDefFieldInfoCSV = FolderProperty.DataFields
+                            saAssocFields = FolderProperty.DataFields
                         End If
 
                         iRetVal = becalls.AssociateDDWithFoldDoc(ArrSrchFolders(indexcount).FolderId, "F", AssocDDataClassID, sErrdescription, _
-                                                          saDataDefFieldInfoCSV, AssocObjName)
+                                                          saAssocFields, AssocObjName)
 
                         If iRetVal = 0 Then
                             CSVImportUtility.CSVLog.WriteCSVLog("Line No " & linenumber & " Folder " & ArrSrchFolders(indexcount).FolderName & " Updated with dataclass " & SrchAndUpdateInfo.AssociatedDataClassName, DataCSVFileName & "_UpdStatus")

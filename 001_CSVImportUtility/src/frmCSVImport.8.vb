@@ -26,6 +26,7 @@ Partial Public Class frmCSVImport
         Dim retcode As Integer
         Dim isIndex As String
         Try
+            sErrdescription = ""
             Dim valid As Boolean = documentFilePathValidation(sfileName)
             If valid Then
                 sDocType = sfileName.Substring(sfileName.LastIndexOf(".") + 1)
@@ -121,6 +122,8 @@ Partial Public Class frmCSVImport
                     Return New TagDocument
                 End If
 
+            ElseIf sErrdescription = "" Then
+                sErrdescription = ""
             End If
             ' delete temp file 
             If File.Exists(docTifToDelete) Then

@@ -300,6 +300,8 @@ Partial Public Class frmCSVImport
                 ' totals.
                 If CSVRecord <> "" Then
                     If RBtnImport.Checked = True Then
+                        IntRet = 0
+                        blnValidTif = False
                         appSelection = ValidateImportDocCSV(CSVRecord, IntRet, blnValidTif, recNum, DataCSVFileName)
                         ' IntRet is summed as the TIF page count. blnValidTif True is tallied in
                         ' intTifOfInvalidImport, which the summary reports as the number of valid
@@ -480,10 +482,9 @@ Partial Public Class frmCSVImport
         Catch ex As Exception
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
-            ' VB converts a True comparison to -1 and False to 0. So this returns -1 only if
-            ' ValidationFlag was already -1 when the exception was thrown; otherwise it returns 0,
-            ' and the caller treats only -1 as invalid.
-            Return CInt(ValidationFlag = -1)
+            ' A row that cannot be checked (too few columns, non-numeric value) is invalid.
+            sError = ex.Message
+            Return -1
         End Try
 
     End Function

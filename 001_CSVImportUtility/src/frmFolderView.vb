@@ -79,7 +79,7 @@ Public Class frmFolderView
                     lnklblNext.Enabled = True
                     lnklblPrevious.Enabled = False
 
-                    startfrmnext = TotalSearchResults
+                    startfrmnext = 1 + glbBatchSize
 
                 Else
                     lnklblNext.Enabled = False
@@ -204,7 +204,7 @@ Public Class frmFolderView
                 Else
                     lnklblPrevious.Enabled = False
                     lnklblNext.Enabled = True
-                    startfrmnext = TotalSearchResults
+                    startfrmnext = 1 + glbBatchSize
                 End If
 
             End If
@@ -313,7 +313,7 @@ Public Class frmFolderView
                     lnklblNext.Enabled = True
                     lnklblPrevious.Enabled = False
 
-                    startfrmnext = TotalSearchResults
+                    startfrmnext = 1 + glbBatchSize
 
                 Else
                     lnklblNext.Enabled = False
@@ -341,7 +341,6 @@ Public Class frmFolderView
             Dim TotalSearchResults As Integer
             Dim i As Integer, j As Integer
             lngParentFoldId(0) = lblLookInFolder.Tag
-            glbParentFolderId = lblLookInFolder.Tag
             ' Must run before the label's Tag is overwritten, because the parent id is looked up
             ' from the current folder.
             Ifolderlist = becalls.GetFolderProp(sErrdescription, lngParentFoldId(0), lngFlag, "N")
@@ -352,6 +351,7 @@ Public Class frmFolderView
             ' disabled at the root, so normally it is only clickable once a "\" has been added.
             lblLookInFolder.Text = lblLookInFolder.Text.Substring(0, lblLookInFolder.Text.LastIndexOf("\"))
             lblLookInFolder.Tag = lnkRootFolder.Tag
+            glbParentFolderId = lblLookInFolder.Tag
 
             If lngParentFoldId(0) = 0 Then
                 lnkRootFolder.Enabled = False
@@ -380,7 +380,7 @@ Public Class frmFolderView
 
                     lnklblNext.Enabled = True
                     lnklblPrevious.Enabled = False
-                    startfrmnext = TotalSearchResults
+                    startfrmnext = 1 + glbBatchSize
                 Else
                     lnklblNext.Enabled = False
                 End If

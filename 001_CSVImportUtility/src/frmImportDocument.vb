@@ -39,7 +39,7 @@ Public Class frmImportDocument
 
             msDocImportCSVFile = ReadValuesFromFile(CSVDocFilePath)
 
-            If msFieldFromCSVFile Is Nothing = False Then 'if file is empty display the error msg
+            If msDocImportCSVFile Is Nothing = False Then 'if file is empty display the error msg
                 FillValuesInComboBoxes(msDocImportCSVFile)
                 btnfolDCAdd.Enabled = True
                 btnDocDCAdd.Enabled = True
@@ -183,14 +183,14 @@ Public Class frmImportDocument
 
                                 Dim dastr As ListViewItem
                                 For i = 0 To UBound(CSVAssocFieldIds)
-                                    If CSVAssocFieldIds(i) = "0" Then
+                                    If CSVAssocFieldIds(i) <> "" Then
                                         dastr = lvwDocDataFldval.Items.Add(DCFieldNames(i))
                                         dastr.SubItems(0).Tag = DCFieldIds(i)
                                         dastr.SubItems.Add(linkinfoValues.CSVFieldName(CSVAssocFieldIds(i)))
                                         dastr.SubItems(1).Tag = CSVAssocFieldIds(i)
                                         dastr.SubItems.Add(cmbDocDataClass.SelectedItem)
                                         dastr.SubItems(2).Tag = cmbDocDataClass.SelectedItem.ToString
-                                        lvwDocDataFldval.Items.Item(i).Checked = Boolean.Parse(sFDataValueType(i))
+                                        dastr.Checked = Boolean.Parse(sFDataValueType(i))
                                     End If
                                 Next
 
@@ -214,14 +214,14 @@ Public Class frmImportDocument
 
                                 Dim dastr As ListViewItem
                                 For i = 0 To UBound(CSVAssocFieldIds)
-                                    If CSVAssocFieldIds(i) = "0" Then
+                                    If CSVAssocFieldIds(i) <> "" Then
                                         dastr = lvwFolDataFldval.Items.Add(DCFieldNames(i))
                                         dastr.SubItems(0).Tag = DCFieldIds(i)
                                         dastr.SubItems.Add(linkinfoValues.CSVFieldName(CSVAssocFieldIds(i)))
                                         dastr.SubItems(1).Tag = CSVAssocFieldIds(i)
                                         dastr.SubItems.Add(cmbFolDataClass.SelectedItem)
                                         dastr.SubItems(2).Tag = cmbFolDataClass.SelectedItem.ToString
-                                        lvwFolDataFldval.Items.Item(i).Checked = Boolean.Parse(sFDataValueType(i))
+                                        dastr.Checked = Boolean.Parse(sFDataValueType(i))
                                     End If
                                 Next
 

@@ -130,8 +130,8 @@ Public Class frmUpdateDocument
             Dim iLoop As Int16
             cmbAssDataClass.AutoCompleteCustomSource.Clear()
             cmbSrchDataClass.AutoCompleteCustomSource.Clear()
-            ' The association ID list starts with "-1" before the class IDs, while Items get only
-            ' the class names.
+            ' The association list starts with "None" (ID "-1") before the classes.
+            cmbAssDataClass.Items.Add("None")
             cmbAssDataClass.AutoCompleteCustomSource.Add("-1")
             For iLoop = 0 To UBound(dataClassList)
                 cmbAssDataClass.Items.Add(dataClassList(iLoop).Name)

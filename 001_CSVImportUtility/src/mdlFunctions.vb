@@ -420,6 +420,9 @@ Module mdlFunctions
 
         Dim oXMLReader As XmlTextReader
         Dim oBulkUserTable As New TagBulkUser
+        ' No mapping writes Account, nor usually ParentGroup: -1 keeps them unmapped, not column 0.
+        oBulkUserTable.AccountFrom = -1
+        oBulkUserTable.ParentGroupFrom = -1
         Try
             oXMLReader = New XmlTextReader(UploadBulkUserXMLPath)
             oXMLReader.Read()

@@ -583,6 +583,7 @@ Public Class BackendCalls
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
         End Try
+        Return iStatus
     End Function
 
     ''' <summary>

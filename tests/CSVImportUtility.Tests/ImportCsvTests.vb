@@ -1,0 +1,100 @@
+Imports System.Reflection
+
+''' <summary>
+''' Import Document task from a CSV: one row through CreateDocandAssociateValues against the server
+''' stand-in (seed classes Invoice 1: fields 1-3, Customer 2: fields 4-6), the row validator, and the
+''' sync of a CSV with its sync file.
+''' </summary>
+<Collection("server")>
+Public Class ImportCsvTests
+    Implements IDisposable
+
+    Private ReadOnly oServer As DocServerFixture
+    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
+    Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly oForm As New frmCSVImport
+    ' The message boxes the sync shows are closed as they open.
+    Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 200}
+
+    Public Sub New(ByVal oFixture As DocServerFixture)
+        oServer = oFixture
+        Directory.CreateDirectory(sDir)
+        mdlGlobal.appPath = sDir
+        File.WriteAllText(Path.Combine(sDir, "a.pdf"), "%PDF-1.4 test")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oTimer.Dispose()
+        oForm.Dispose()
+        mdlGlobal.appPath = sOldAppPath
+        Directory.Delete(sDir, True)
+    End Sub
+
+    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
+        For Each oOpen As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()
+            If oOpen.Modal Then oOpen.Close()
+        Next
+    End Sub
+
+    ''' <summary>A mapping as frmImportDocument saves it: columns path, name, folder, InvoiceNo, InvoiceDate, CustomerName.</summary>
+    Private Sub SetMapping()
+        Dim oLink As New DataStructureModule.TagLinkInformation With {.CabinetName = DocServerFixture.Cabinet,
+            .FileNameFrom = 0, .DocNameFrom = 1, .FolNameFrom = 2, .DateFormat = "dd/mm/yyyy", .CompressImage = "False",
+            .DocDataClassName = "Invoice", .DocDataClassId = "1", .DocDCFieldId = "1,3", .DocDCFieldName = "InvoiceNo,InvoiceDate",
+            .DocDCFieldType = "S,D", .DocDCFieldValueType = "True,False", .DocDCFieldLength = "20,10", .CSVDocAssocFieldId = "3,4",
+            .FolDataClassName = "Customer", .FolDataClassId = "2", .FolDCFieldId = "4", .FolDCFieldName = "CustomerName",
+            .FolDCFieldType = "S", .FolDCFieldValueType = "False", .FolDCFieldLength = "50", .CSVFolAssocFieldId = "5"}
+        GetType(frmCSVImport).GetField("linkinfoValues", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oForm, oLink)
+    End Sub
+
+    Private Function Folder(ByVal lParent As Integer, ByVal sFolderName As String) As TagFolder
+        Dim oFound() As TagFolder = mdlGlobal.becalls.SearchFolder(New Integer() {lParent}, "N", sFolderName, "", "", "", "", "", "", "N", Nothing)
+        Return mdlGlobal.becalls.GetFolderProp("", oFound.Single().FolderId, 0, "Y")
+    End Function
+
+    Private Function Value(ByVal oFields() As TagIndex, ByVal sField As String) As String
+        Return oFields.Single(Function(x) x.sIndexName = sField).sIndexValue
+    End Function
+
+    <Fact>
+    Public Sub RowIsStoredInItsFolderWithValuesAndAMissingFileIsLoggedWithItsReason()
+        Dim sRoot As String = "I" & Guid.NewGuid().ToString("N")
+        oServer.Connect()
+        SetMapping()
+        oForm.RBtnImpCSV.Checked = True
+
+        Assert.Equal(0, oForm.CreateDocandAssociateValues(Path.Combine(sDir, "a.pdf") & ",Invoice A," & sRoot & "/2020,A-001,05/11/2020,Acme", DocServerFixture.Cabinet & "/", "imp", 2))
+        Assert.Equal(-1, oForm.CreateDocandAssociateValues(Path.Combine(sDir, "gone.pdf") & ",Gone," & sRoot & "/2020,C-003,07/11/2020,Acme", DocServerFixture.Cabinet & "/", "imp", 3))
+
+        Dim oFolder As TagFolder = Folder(Folder(0, sRoot).FolderId, "2020")
+        Assert.Equal("Acme", Value(oFolder.DataFields, "CustomerName"))
+        Dim oDoc As TagDocument = mdlGlobal.becalls.SearchDocument(New Integer() {oFolder.FolderId}, "N", "*", "", "", "", "", "N", Nothing).Single()
+        oDoc = mdlGlobal.becalls.GetDocumentProp("", oDoc.DocumentId, 0)
+        Assert.Equal("Invoice A", oDoc.DocName)
+        Assert.Equal("A-001", Value(oDoc.DataFields, "InvoiceNo"))
+        Assert.Equal("2020-11-05", Value(oDoc.DataFields, "InvoiceDate"))
+        Assert.Contains("gone.pdf does not exist.", File.ReadAllText(Path.Combine(sDir, "LOGS", "imp_UplError.log")))
+    End Sub
+
+    <Fact>
+    Public Sub RowThatRaisesAnErrorIsInvalid()
+        SetMapping()
+        ' The file exists and is named well; the folder column is missing.
+        Dim oArgs() As Object = {Path.Combine(sDir, "a.pdf"), 0, False, 2, "val"}
+        Assert.Equal(-1, GetType(frmCSVImport).GetMethod("ValidateImportDocCSV", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, oArgs))
+    End Sub
+
+    <Fact>
+    Public Sub SyncKeepsTheHeaderAndTheFailedRows()
+        Dim sCsv As String = Path.Combine(sDir, "batch.csv")
+        File.WriteAllText(sCsv, "Path,Name" & vbCrLf & "a.pdf,A" & vbCrLf & "b.pdf,B" & vbCrLf & "c.pdf,C" & vbCrLf)
+        File.WriteAllText(Path.Combine(sDir, "batch_Sync.CSV"), "Success" & vbCrLf & "Failure" & vbCrLf & "Success" & vbCrLf)
+        oForm.TxtCSVPath.Text = sCsv
+        oForm.ChkMrkFrstRowasHdr.Checked = True
+        oTimer.Start()
+
+        GetType(frmCSVImport).GetMethod("cmdSyncCSVFile_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, New Object() {Nothing, EventArgs.Empty})
+
+        Assert.Equal(New String() {"Path,Name", "b.pdf,B"}, File.ReadAllLines(sCsv))
+    End Sub
+End Class
