@@ -419,7 +419,8 @@ Partial Public Class frmCSVImport
         Catch ex As Exception
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
-            Return CInt(iRetVal = -1)
+            ' A row that raises an error is invalid.
+            Return -1
         End Try
     End Function
 #End Region

@@ -251,6 +251,7 @@ Partial Public Class frmCSVImport
             If ChkMrkFrstRowasHdr.Checked = True Then
                 'it is file header 
                 FileLineStr = csvfileStream.ReadLine()
+                tempFileStream.WriteLine(FileLineStr)
                 progbarCnt = progbarCnt + 1
             End If
 

@@ -9,9 +9,7 @@ Partial Public Class frmCSVImport
     Private Sub BtnDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDone.Click
         Try
             Me.Cursor = Cursors.WaitCursor
-            If Me.ChkConvertImage.Checked = True Then
-                gbConvertImage = True
-            End If
+            gbConvertImage = Me.ChkConvertImage.Checked
             Dim sIntSysName, Ext, sRootFolderId As String
             Dim RsTags() As TagFolder
             Dim iCount As Short

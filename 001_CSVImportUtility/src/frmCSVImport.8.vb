@@ -123,7 +123,7 @@ Partial Public Class frmCSVImport
                 End If
 
             ElseIf sErrdescription = "" Then
-                sErrdescription = ""
+                sErrdescription = sfileName + " does not exist."
             End If
             ' delete temp file 
             If File.Exists(docTifToDelete) Then

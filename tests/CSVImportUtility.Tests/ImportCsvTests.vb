@@ -81,7 +81,7 @@ Public Class ImportCsvTests
         SetMapping()
         ' The file exists and is named well; the folder column is missing.
         Dim oArgs() As Object = {Path.Combine(sDir, "a.pdf"), 0, False, 2, "val"}
-        Assert.Equal(-1, GetType(frmCSVImport).GetMethod("ValidateImportDocCSV", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, oArgs))
+        Assert.Equal(-1, CInt(GetType(frmCSVImport).GetMethod("ValidateImportDocCSV", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, oArgs)))
     End Sub
 
     <Fact>
