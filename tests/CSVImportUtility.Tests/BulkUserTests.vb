@@ -5,29 +5,20 @@ Imports System.Reflection
 ''' </summary>
 <Collection("server")>
 Public Class BulkUserTests
-    Implements IDisposable
+    Inherits AppPathTestBase
 
     Private Const Header As String = "UserName,Password,NeverExpires,ExpiresIn,PersonalName,FamilyName,Email,Fax,ExpiryDate,Comment"
     Private ReadOnly oServer As DocServerFixture
-    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
-    Private ReadOnly sDir As String
 
     Public Sub New(ByVal oFixture As DocServerFixture)
         oServer = oFixture
-        sDir = Path.Combine(Path.GetTempPath(), "bulkuser-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(sDir, "BulkUserCreation"))
-        mdlGlobal.appPath = sDir
         ' A mapping as frmBulkUserCreation saves it: every column mapped in header order.
         File.WriteAllText(Path.Combine(sDir, "BulkUserCreation", "Users.xml"), "<?xml version=""1.0""?><LinkBulkUserInformation>" &
             "<UserName>0</UserName><Password>1</Password><PasswordNeverExpires>2</PasswordNeverExpires><PasswordExpiresIn>3</PasswordExpiresIn>" &
             "<PersonalName>4</PersonalName><FamilyName>5</FamilyName><Email>6</Email><Fax>7</Fax><AccountExpiryDate>8</AccountExpiryDate>" &
             "<Comment>9</Comment><ISDomainUser>False</ISDomainUser><CSVFieldName>" & Header & "</CSVFieldName></LinkBulkUserInformation>")
         mdlGlobal.UploadBulkUserXMLPath = Path.Combine(sDir, "BulkUserCreation", "Users.xml")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mdlGlobal.appPath = sOldAppPath
-        Directory.Delete(sDir, True)
     End Sub
 
     <Fact>

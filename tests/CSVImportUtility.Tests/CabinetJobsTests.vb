@@ -3,18 +3,13 @@
 ''' Each test works in its own temporary appPath, where CabinetInfo.xml lives.
 ''' </summary>
 Public MustInherit Class CabinetFileTestBase
-    Implements IDisposable
+    Inherits AppPathTestBase
 
-    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
-    Protected ReadOnly sDir As String
     Protected sShown As String
     Private WithEvents oAnswerTimer As New System.Windows.Forms.Timer With {.Interval = 100}
     Private oAnswer As System.Windows.Forms.DialogResult
 
     Protected Sub New()
-        sDir = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(sDir)
-        mdlGlobal.appPath = sDir
         mdlFunctions.GetRegisteredCabinetList()
     End Sub
 
@@ -42,12 +37,6 @@ Public MustInherit Class CabinetFileTestBase
                 Exit For
             End If
         Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mdlGlobal.appPath = sOldAppPath
-        mdlGlobal.cablist = Nothing
-        Directory.Delete(sDir, True)
     End Sub
 End Class
 

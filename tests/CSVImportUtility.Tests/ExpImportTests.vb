@@ -6,11 +6,9 @@ Imports System.Reflection
 ''' </summary>
 <Collection("server")>
 Public Class ExpImportTests
-    Implements IDisposable
+    Inherits AppPathTestBase
 
     Private ReadOnly oServer As DocServerFixture
-    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
-    Private ReadOnly sDir As String
     Private ReadOnly sName As String = "Exp" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly oForm As New frmCSVImport
     ' The message boxes the import shows at its end are closed as they open.
@@ -18,19 +16,15 @@ Public Class ExpImportTests
 
     Public Sub New(ByVal oFixture As DocServerFixture)
         oServer = oFixture
-        sDir = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(sDir)
-        mdlGlobal.appPath = sDir
         File.WriteAllText(Path.Combine(sDir, "a.pdf"), "%PDF-1.4 test")
         oServer.Connect()
         oTimer.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         oTimer.Dispose()
         oForm.Dispose()
-        mdlGlobal.appPath = sOldAppPath
-        Directory.Delete(sDir, True)
+        MyBase.Dispose()
     End Sub
 
     Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick

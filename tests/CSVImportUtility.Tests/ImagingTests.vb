@@ -8,20 +8,7 @@ Imports System.Reflection
 ''' </summary>
 <Collection("appPath")>
 Public Class ImagingTests
-    Implements IDisposable
-
-    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
-    Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        Directory.CreateDirectory(sDir)
-        mdlGlobal.appPath = sDir
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mdlGlobal.appPath = sOldAppPath
-        Directory.Delete(sDir, True)
-    End Sub
+    Inherits AppPathTestBase
 
     ''' <summary>A 60x30 colour BMP (96 dpi).</summary>
     Private Function MakeBmp() As String

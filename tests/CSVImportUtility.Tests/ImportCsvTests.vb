@@ -7,27 +7,22 @@ Imports System.Reflection
 ''' </summary>
 <Collection("server")>
 Public Class ImportCsvTests
-    Implements IDisposable
+    Inherits AppPathTestBase
 
     Private ReadOnly oServer As DocServerFixture
-    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
-    Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly oForm As New frmCSVImport
     ' The message boxes the sync shows are closed as they open.
     Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 200}
 
     Public Sub New(ByVal oFixture As DocServerFixture)
         oServer = oFixture
-        Directory.CreateDirectory(sDir)
-        mdlGlobal.appPath = sDir
         File.WriteAllText(Path.Combine(sDir, "a.pdf"), "%PDF-1.4 test")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         oTimer.Dispose()
         oForm.Dispose()
-        mdlGlobal.appPath = sOldAppPath
-        Directory.Delete(sDir, True)
+        MyBase.Dispose()
     End Sub
 
     Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick

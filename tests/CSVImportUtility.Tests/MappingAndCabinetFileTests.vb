@@ -3,22 +3,7 @@
 ''' </summary>
 <Collection("appPath")>
 Public Class MappingAndCabinetFileTests
-    Implements IDisposable
-
-    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
-    Private ReadOnly sDir As String
-
-    Public Sub New()
-        sDir = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(sDir)
-        mdlGlobal.appPath = sDir
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mdlGlobal.appPath = sOldAppPath
-        mdlGlobal.cablist = Nothing
-        Directory.Delete(sDir, True)
-    End Sub
+    Inherits AppPathTestBase
 
     <Fact>
     Public Sub QuotedCsvPiecesLoseTheirQuotesAndUnquotedOnesAreTrimmed()

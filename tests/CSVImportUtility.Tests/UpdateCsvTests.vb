@@ -6,23 +6,14 @@ Imports System.Reflection
 ''' </summary>
 <Collection("server")>
 Public Class UpdateCsvTests
-    Implements IDisposable
+    Inherits AppPathTestBase
 
     Private ReadOnly oServer As DocServerFixture
-    Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
-    Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly sRoot As String = "U" & Guid.NewGuid().ToString("N")
 
     Public Sub New(ByVal oFixture As DocServerFixture)
         oServer = oFixture
         oServer.Connect()
-        Directory.CreateDirectory(sDir)
-        mdlGlobal.appPath = sDir
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mdlGlobal.appPath = sOldAppPath
-        Directory.Delete(sDir, True)
     End Sub
 
     Private Shared Function Fields(ByVal ParamArray sPairs() As String) As TagIndex()
