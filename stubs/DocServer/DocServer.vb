@@ -374,7 +374,7 @@ Module DocServer
     '----------------------------------------------------------------------------------------- users
 
     Private Function UserElement(u As User) As XElement
-        Return New XElement("User", E("UserIndex", u.Index), E("Name", u.Name), E("PersonalName", u.PersonalName))
+        Return New XElement("User", E("UserIndex", u.Index), E("Name", u.Name), E("PersonalName", u.PersonalName), E("MailId", u.MailId))
     End Function
 
     Private Function GroupList(opt As String, req As XElement, s As Session) As XElement
@@ -410,7 +410,7 @@ Module DocServer
         Dim group = ToInt(V(req, "ParentGroupIndex"))
         If Not s.Cab.Groups.ContainsKey(group) Then Return Fail(opt, ST_FAIL, "Group " & group & " not found.")
         s.Cab.LastUserId += 1
-        Dim u As New User With {.Index = s.Cab.LastUserId, .Name = name, .Password = Raw(req, "Password"), .PersonalName = V(req, "PersonalName")}
+        Dim u As New User With {.Index = s.Cab.LastUserId, .Name = name, .Password = Raw(req, "Password"), .PersonalName = V(req, "PersonalName"), .MailId = V(req, "MailId")}
         u.Groups.Add(group)
         s.Cab.Users.Add(u)
         Return Ok(opt, E("UserIndex", u.Index))

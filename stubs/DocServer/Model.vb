@@ -9,7 +9,7 @@ End Class
 
 Class User
     Public Index As Integer
-    Public Name, Password, PersonalName As String
+    Public Name, Password, PersonalName, MailId As String
     Public Groups As New List(Of Integer)
     Public Failed As Integer
 End Class
