@@ -19,3 +19,30 @@ Public MustInherit Class AppPathTestBase
         Directory.Delete(sDir, True)
     End Sub
 End Class
+
+''' <summary>
+''' The main window over a temporary appPath holding a.pdf, with a timer that, once started, closes the
+''' message boxes the window shows as they open.
+''' </summary>
+Public MustInherit Class MainFormTestBase
+    Inherits AppPathTestBase
+
+    Protected ReadOnly oForm As New frmCSVImport
+    Protected WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 200}
+
+    Protected Sub New()
+        File.WriteAllText(Path.Combine(sDir, "a.pdf"), "%PDF-1.4 test")
+    End Sub
+
+    Public Overrides Sub Dispose()
+        oTimer.Dispose()
+        oForm.Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
+        For Each oOpen As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()
+            If oOpen.Modal Then oOpen.Close()
+        Next
+    End Sub
+End Class

@@ -6,31 +6,15 @@ Imports System.Reflection
 ''' </summary>
 <Collection("server")>
 Public Class ExpImportTests
-    Inherits AppPathTestBase
+    Inherits MainFormTestBase
 
     Private ReadOnly oServer As DocServerFixture
     Private ReadOnly sName As String = "Exp" & Guid.NewGuid().ToString("N").Substring(0, 8)
-    Private ReadOnly oForm As New frmCSVImport
-    ' The message boxes the import shows at its end are closed as they open.
-    Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 200}
 
     Public Sub New(ByVal oFixture As DocServerFixture)
         oServer = oFixture
-        File.WriteAllText(Path.Combine(sDir, "a.pdf"), "%PDF-1.4 test")
         oServer.Connect()
         oTimer.Start()
-    End Sub
-
-    Public Overrides Sub Dispose()
-        oTimer.Dispose()
-        oForm.Dispose()
-        MyBase.Dispose()
-    End Sub
-
-    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
-        For Each oOpen As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()
-            If oOpen.Modal Then oOpen.Close()
-        Next
     End Sub
 
     ''' <summary>Runs the EXP import as Done does for the root folder given by its id and path.</summary>

@@ -7,28 +7,12 @@ Imports System.Reflection
 ''' </summary>
 <Collection("server")>
 Public Class ImportCsvTests
-    Inherits AppPathTestBase
+    Inherits MainFormTestBase
 
     Private ReadOnly oServer As DocServerFixture
-    Private ReadOnly oForm As New frmCSVImport
-    ' The message boxes the sync shows are closed as they open.
-    Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 200}
 
     Public Sub New(ByVal oFixture As DocServerFixture)
         oServer = oFixture
-        File.WriteAllText(Path.Combine(sDir, "a.pdf"), "%PDF-1.4 test")
-    End Sub
-
-    Public Overrides Sub Dispose()
-        oTimer.Dispose()
-        oForm.Dispose()
-        MyBase.Dispose()
-    End Sub
-
-    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
-        For Each oOpen As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()
-            If oOpen.Modal Then oOpen.Close()
-        Next
     End Sub
 
     ''' <summary>A mapping as frmImportDocument saves it: columns path, name, folder, InvoiceNo, InvoiceDate, CustomerName.</summary>
