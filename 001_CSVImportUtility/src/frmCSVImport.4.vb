@@ -156,7 +156,7 @@ Partial Public Class frmCSVImport
                         End If
                         vMsg = MessageBox.Show(My.Resources.str017, My.Resources.str012, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                         If vMsg = DialogResult.Yes Then
-
+                            Shell("notepad.exe """ & appPath & "\LOGS\" & Path.GetFileNameWithoutExtension(inputfile) & "_EXPSTATUS.log""", AppWinStyle.MaximizedFocus)
                         End If
                     ElseIf vExportMode = "FOLDER" Then
                         sErrDesc = ""

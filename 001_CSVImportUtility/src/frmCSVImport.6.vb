@@ -138,7 +138,7 @@ Partial Public Class frmCSVImport
             If ChkMrkFrstRowasHdr.Checked = True Then
                 ' The header is counted in lngLineNumber so per-line log numbers match physical
                 ' CSV line numbers. It is copied to temp.txt so it survives the rewrite.
-                CSVLog.WriteCSVLog("Line 1 is being  considered as header.", DataCSVFileName & "_UplStatus")
+                CSVLog.WriteCSVLog("Line 1 is being  considered as header.", DataCSVFileName & IIf(RBtnUpdate.Checked, "_UpdStatus", IIf(RBtnBulkUser.Checked, "_UsrStatus", "_UplStatus")))
                 strTextLine = txtReader.ReadLine()
                 If ((ChkdelLine.Checked) = True) Then
                     txtWriter.WriteLine(strTextLine)

@@ -243,7 +243,7 @@ Partial Public Class frmCSVImport
             If (aryTif.XResolutionInches > xres_tiff) Then
 
                 'copy the Tiff file into Temp directory
-                sTempFile = appPath & "/" & IO.Path.GetFileName(sFileName)
+                sTempFile = appPath & "/Compress_" & IO.Path.GetFileName(sFileName)
                 If Not File.Exists(sTempFile) Then
                     File.Copy(sFileName, sTempFile)
                 End If

@@ -471,7 +471,7 @@ Partial Public Class frmCSVImport
                    (CInt(strDate(1)) > 12 Or CInt(strDate(1)) < 1) OrElse _
                    (CInt(strDate(2)) > DateTime.DaysInMonth(CInt(strDate(0)), CInt(strDate(1)))) Then
                     ValidationFlag = -1
-                    CSVLog.WriteValidationLog("Account Expiry Date : " + strAccExpDate + ": should only be True or False : " & LineNumber, ErrFilePath)
+                    CSVLog.WriteValidationLog("Account Expiry Date : " + strAccExpDate + ": should only be of Date Type : " & LineNumber, ErrFilePath)
                     sError = "Account Expiry Date : " + strAccExpDate + ":should only be of Date Type. "
                     Return ValidationFlag
                 End If

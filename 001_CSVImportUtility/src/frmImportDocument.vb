@@ -484,8 +484,7 @@ Public Class frmImportDocument
     End Function
     Private Sub lvwFolDataFldval_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwFolDataFldval.Enter
         Try
-            ' Remove is enabled only while the list has focus and holds rows, and Leave disables
-            ' it again.
+            ' Remove is enabled once the list has had focus while holding rows.
             If Not lvwFolDataFldval.Items.Count = 0 Then
                 btnfolDCRemove.Enabled = True
             End If
@@ -495,9 +494,6 @@ Public Class frmImportDocument
         End Try
     End Sub
 
-    Private Sub lvwFolDataFldval_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwFolDataFldval.Leave
-        btnfolDCRemove.Enabled = False
-    End Sub
     Private Sub btnfolDCRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnfolDCRemove.Click
         Try
             ' With nothing selected, Item(0) throws; this is caught and logged.
@@ -566,9 +562,6 @@ Public Class frmImportDocument
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
         End Try
-    End Sub
-    Private Sub lvwDocDataFldval_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwDocDataFldval.Leave
-        BtnDocRemove.Enabled = False
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click

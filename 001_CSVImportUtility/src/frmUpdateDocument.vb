@@ -430,14 +430,10 @@ Public Class frmUpdateDocument
     End Function
 
 
-    Private Sub lvwSrchDataFldValue_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwSrchDataFldValue.Leave
-        BtnRemove.Enabled = False
-    End Sub
 
     Private Sub lvwSrchDataFldValue_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwSrchDataFldValue.Enter
         Try
-            ' Remove is enabled only while the list has focus and has rows; Leave disables it
-            ' again.
+            ' Remove is enabled once the list has had focus while holding rows.
             If lvwSrchDataFldValue.Items.Count <> 0 Then
                 BtnRemove.Enabled = True
             End If
@@ -755,9 +751,6 @@ Public Class frmUpdateDocument
 
     End Sub
 
-    Private Sub lvwAssociateDataFldValue_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwAssociateDataFldValue.Leave
-        BtnAssRem.Enabled = False
-    End Sub
 
     Private Sub BtnAssRem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAssRem.Click
         Try

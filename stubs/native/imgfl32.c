@@ -1,6 +1,6 @@
 /* Stand-in (not the real library) for the Windows imaging file library IMGFL32.DLL: only the functions the
- * import program calls. TIFF is read and written with libtiff; BMP, GIF and JPEG are read with stb_image.
- * PCX and DCX have no reader here: those calls fail with ERR_FORMAT. Pictures are held in handles.c. */
+ * import program calls. TIFF is read and written with libtiff; BMP, GIF and JPEG are read with stb_image;
+ * PCX and DCX (every page) with ImageMagick's MagickWand. Pictures are held in handles.c. */
 #include "handles.h"
 #include <stdio.h>
 #include <stdlib.h>
@@ -8,6 +8,7 @@
 #include <unistd.h>
 #include <tiffio.h>
 #include <stb_image.h>
+#include <wand/MagickWand.h>
 
 /* The callers' TifFileInfo and tagCompInfo structures. */
 typedef struct { int32_t OpMode, PageNo; } tiffileinfo_t;
@@ -616,17 +617,92 @@ EXPORT int NGIMFLGL_GetFileFormat(const char *fname, int *type)
     return *type ? OK : ERR_FORMAT;
 }
 
-/* PCX and DCX: no reader in this stand-in. */
-EXPORT int NGIMFLDX_PcxNameToDIB(const char *fname, int *hdib)
+/* ---- PCX and DCX through ImageMagick's MagickWand ---- */
+
+/* The callers' TDCXCompInfo structure: a compression scheme for each depth, as tagCompInfo's CompScheme. */
+typedef struct { int32_t Flag, Bilevel, BitCount4, BitCount8, BitCount24, JPEGFormat, YCbCrSubSample, LQuality, CQuality; } dcxcompinfo_t;
+
+/* Reads every page of fname with ImageMagick's coder (PCX or DCX) alone, so a file of another format fails. */
+static int read_pcx(const char *fname, const char *coder, MagickWand **out)
 {
-    (void)fname;
-    if (!bad_out(hdib))
-        *hdib = 0;
-    return ERR_FORMAT;
+    char *p = unix_path(fname), *spec = NULL;
+    MagickWand *w;
+    int r = ERR_FORMAT;
+    if (!p || access(p, R_OK) != 0 || !(spec = malloc(strlen(coder) + strlen(p) + 2))) {
+        free(p);
+        return ERR_FILE;
+    }
+    sprintf(spec, "%s:%s", coder, p);
+    if (!IsMagickWandInstantiated())
+        MagickWandGenesis();
+    w = NewMagickWand();
+    if (MagickReadImage(w, spec) && MagickGetNumberImages(w) > 0) {
+        *out = w;
+        r = OK;
+    } else
+        DestroyMagickWand(w);
+    free(spec);
+    free(p);
+    return r;
 }
 
-EXPORT int NGIMFLDX_DcxToTif6(const char *dcx, const char *tif, int striptile, void *ci)
+/* The wand's current page as a picture (1, 4 or 8 bits with a palette when it has at most 256 colours), with its resolution. */
+static dib_t *page_dib(MagickWand *w)
 {
-    (void)dcx, (void)tif, (void)striptile, (void)ci;
-    return ERR_FORMAT;
+    size_t cw = MagickGetImageWidth(w), ch = MagickGetImageHeight(w);
+    unsigned char *px = malloc(cw * ch * 3);
+    double x = 0, y = 0, k = MagickGetImageUnits(w) == PixelsPerCentimeterResolution ? 2.54 : 1;
+    dib_t *d = NULL;
+    if (px && MagickExportImagePixels(w, 0, 0, cw, ch, "RGB", CharPixel, px))
+        d = from_pixels(px, (int)cw, (int)ch, 3, 1);
+    free(px);
+    if (d && MagickGetImageResolution(w, &x, &y)) {
+        d->xdpi = x > 0 ? x * k : 0;
+        d->ydpi = y > 0 ? y * k : 0;
+    }
+    return d;
+}
+
+EXPORT int NGIMFLDX_PcxNameToDIB(const char *fname, int *hdib)
+{
+    MagickWand *w;
+    int r;
+    if (bad_out(hdib))
+        return ERR_ARG;
+    *hdib = 0;
+    r = read_pcx(fname, "PCX", &w);
+    if (r != OK)
+        return r;
+    r = new_dib_handle(page_dib(w), hdib);
+    DestroyMagickWand(w);
+    return r;
+}
+
+/* Writes every page of the DCX as a page of the TIFF, each with the scheme ci gives for its depth. */
+EXPORT int NGIMFLDX_DcxToTif6(const char *dcx, const char *tif, int striptile, const dcxcompinfo_t *ci)
+{
+    MagickWand *w;
+    size_t i, n;
+    int r, scheme;
+    dib_t *d;
+    (void)striptile; /* always strips */
+    if (!tif)
+        return ERR_ARG;
+    r = read_pcx(dcx, "DCX", &w);
+    if (r != OK)
+        return r;
+    n = MagickGetNumberImages(w);
+    for (i = 0; i < n && r == OK; i++) {
+        MagickSetIteratorIndex(w, (ssize_t)i);
+        d = page_dib(w);
+        if (!d) {
+            r = ERR_MEM;
+            break;
+        }
+        scheme = !ci ? 0 : d->bpp == 1 ? ci->Bilevel : d->bpp == 4 ? ci->BitCount4 : d->bpp == 8 ? ci->BitCount8 : ci->BitCount24;
+        r = store(d, tif, (int)i + 1, scheme, ci ? ci->LQuality : 0, ci ? ci->YCbCrSubSample : 2);
+        dib_free(d);
+    }
+    DestroyMagickWand(w);
+    return r;
 }

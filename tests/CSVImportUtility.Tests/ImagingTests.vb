@@ -33,6 +33,54 @@ Public Class ImagingTests
         Assert.Equal(1, iPages)
     End Sub
 
+    ''' <summary>A 16x8 PCX page (8 bits, 72 dpi) of palette entry iShade, a gray ramp; each byte is a run of one.</summary>
+    Private Function PcxPage(ByVal iShade As Byte) As Byte()
+        Dim oPcx As New List(Of Byte)(New Byte(127) {})
+        oPcx(0) = 10 : oPcx(1) = 5 : oPcx(2) = 1 : oPcx(3) = 8 : oPcx(8) = 15 : oPcx(10) = 7
+        oPcx(12) = 72 : oPcx(14) = 72 : oPcx(65) = 1 : oPcx(66) = 16 : oPcx(68) = 1
+        For i As Integer = 1 To 16 * 8
+            oPcx.AddRange(New Byte() {&HC1, iShade})
+        Next
+        oPcx.Add(12)
+        For i As Integer = 0 To 255
+            oPcx.AddRange(New Byte() {CByte(i), CByte(i), CByte(i)})
+        Next
+        Return oPcx.ToArray()
+    End Function
+
+    <Fact>
+    Public Sub PcxAndEveryPageOfADcxAreConvertedToATif()
+        Dim sPcx As String = Path.Combine(sDir, "page.pcx"), sDcx As String = Path.Combine(sDir, "fax.dcx")
+        Dim sTif As String = Path.Combine(sDir, "page.TIF"), sDcxTif As String = Path.Combine(sDir, "fax.TIF")
+        Dim iPages As Integer
+        Dim oPage() As Byte = PcxPage(40)
+        File.WriteAllBytes(sPcx, oPage)
+        ' DCX: its mark, the offsets of its two pages ended by 0, then the pages.
+        Dim oDcx As New List(Of Byte)(BitConverter.GetBytes(987654321))
+        oDcx.AddRange(BitConverter.GetBytes(16))
+        oDcx.AddRange(BitConverter.GetBytes(16 + oPage.Length))
+        oDcx.AddRange(BitConverter.GetBytes(0))
+        oDcx.AddRange(oPage)
+        oDcx.AddRange(PcxPage(200))
+        File.WriteAllBytes(sDcx, oDcx.ToArray())
+
+        Using oForm As New frmCSVImport
+            Assert.Equal(1, oForm.ConvertAllFormatImages(sPcx, "PCX", sTif))
+            Assert.Equal(1, oForm.ConvertAllFormatImages(sDcx, "DCX", sDcxTif))
+            Assert.NotEqual(1, oForm.ConvertAllFormatImages(MakeBmp(), "PCX", Path.Combine(sDir, "bmp.TIF")))
+        End Using
+
+        Assert.Equal(1, mdlGlobal.NGIMFLT6_GetPageCountTif6(sTif, iPages))
+        Assert.Equal(1, iPages)
+        Assert.Equal(1, mdlGlobal.NGIMFLT6_GetPageCountTif6(sDcxTif, iPages))
+        Assert.Equal(2, iPages)
+        Using oImage As New Bitmap(sDcxTif)
+            oImage.SelectActiveFrame(FrameDimension.Page, 1)
+            Assert.Equal(New Size(16, 8), oImage.Size)
+            Assert.Equal(200, oImage.GetPixel(3, 3).R)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub CompressionRewritesEveryPageAtTheMappedSizeAndColour()
         Dim sTif As String = Path.Combine(sDir, "in", "three.tif")

@@ -16,9 +16,10 @@ Public Class ImportCsvTests
     End Sub
 
     ''' <summary>A mapping as frmImportDocument saves it: columns path, name, folder, InvoiceNo, InvoiceDate, CustomerName.</summary>
-    Private Sub SetMapping()
+    Private Sub SetMapping(Optional ByVal sCompress As String = "False")
         Dim oLink As New DataStructureModule.TagLinkInformation With {.CabinetName = DocServerFixture.Cabinet,
-            .FileNameFrom = 0, .DocNameFrom = 1, .FolNameFrom = 2, .DateFormat = "dd/mm/yyyy", .CompressImage = "False",
+            .FileNameFrom = 0, .DocNameFrom = 1, .FolNameFrom = 2, .DateFormat = "dd/mm/yyyy", .CompressImage = sCompress,
+            .ImageSize = "50*50", .ImageColor = "GRAY8",
             .DocDataClassName = "Invoice", .DocDataClassId = "1", .DocDCFieldId = "1,3", .DocDCFieldName = "InvoiceNo,InvoiceDate",
             .DocDCFieldType = "S,D", .DocDCFieldValueType = "True,False", .DocDCFieldLength = "20,10", .CSVDocAssocFieldId = "3,4",
             .FolDataClassName = "Customer", .FolDataClassId = "2", .FolDCFieldId = "4", .FolDCFieldName = "CustomerName",
@@ -56,11 +57,40 @@ Public Class ImportCsvTests
     End Sub
 
     <Fact>
+    Public Sub BmpConvertedToTifAndCompressedIsStored()
+        Dim sRoot As String = "T" & Guid.NewGuid().ToString("N")
+        Dim sBmp As String = Path.Combine(sDir, "scan.bmp")
+        Using oBmp As New Drawing.Bitmap(60, 30)
+            oBmp.Save(sBmp, Drawing.Imaging.ImageFormat.Bmp)
+        End Using
+        oServer.Connect()
+        SetMapping("True")
+        oForm.RBtnImpCSV.Checked = True
+        mdlGlobal.gbConvertImage = True
+        Try
+            Assert.Equal(0, oForm.CreateDocandAssociateValues(sBmp & ",Scan," & sRoot & ",S-1,05/11/2020,Acme", DocServerFixture.Cabinet & "/", "conv", 2))
+        Finally
+            mdlGlobal.gbConvertImage = False
+        End Try
+        Dim oDoc As TagDocument = mdlGlobal.becalls.SearchDocument(New Integer() {Folder(0, sRoot).FolderId}, "N", "*", "", "", "", "", "N", Nothing).Single()
+        Assert.Equal("TIF", mdlGlobal.becalls.GetDocumentProp("", oDoc.DocumentId, 0).Doctype)
+    End Sub
+
+    <Fact>
     Public Sub RowThatRaisesAnErrorIsInvalid()
         SetMapping()
         ' The file exists and is named well; the folder column is missing.
         Dim oArgs() As Object = {Path.Combine(sDir, "a.pdf"), 0, False, 2, "val"}
         Assert.Equal(-1, CInt(GetType(frmCSVImport).GetMethod("ValidateImportDocCSV", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, oArgs)))
+    End Sub
+
+    <Fact>
+    Public Sub DoneAndCloseLieInsideTheMainWindow()
+        oTimer.Start()
+        oForm.Show()
+        Windows.Forms.Application.DoEvents()
+        Assert.True(oForm.ClientRectangle.Contains(oForm.cmdDone.Bounds))
+        Assert.True(oForm.ClientRectangle.Contains(oForm.BtnClose.Bounds))
     End Sub
 
     <Fact>
