@@ -22,7 +22,7 @@ End Class
 
 ''' <summary>
 ''' The main window over a temporary appPath holding a.pdf, with a timer that, once started, closes the
-''' message boxes the window shows as they open.
+''' message boxes the window shows as they open, and lookups of what a run left on the server.
 ''' </summary>
 Public MustInherit Class MainFormTestBase
     Inherits AppPathTestBase
@@ -39,6 +39,17 @@ Public MustInherit Class MainFormTestBase
         oForm.Dispose()
         MyBase.Dispose()
     End Sub
+
+    ''' <summary>The one folder of this name under lParent on the server, with its data values.</summary>
+    Protected Function Folder(ByVal lParent As Integer, ByVal sFolderName As String) As TagFolder
+        Dim oFound() As TagFolder = mdlGlobal.becalls.SearchFolder(New Integer() {lParent}, "N", sFolderName, "", "", "", "", "", "", "N", Nothing)
+        Assert.NotNull(oFound)
+        Return mdlGlobal.becalls.GetFolderProp("", oFound.Single().FolderId, 0, "Y")
+    End Function
+
+    Protected Function Value(ByVal oFields() As TagIndex, ByVal sField As String) As String
+        Return oFields.Single(Function(x) x.sIndexName = sField).sIndexValue
+    End Function
 
     Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
         For Each oOpen As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()

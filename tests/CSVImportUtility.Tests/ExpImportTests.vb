@@ -25,16 +25,6 @@ Public Class ExpImportTests
         oForm.ImportDocumentThroughEXP(lRootId.ToString())
     End Sub
 
-    Private Function Folder(ByVal lParent As Integer, ByVal sFolderName As String) As TagFolder
-        Dim oFound() As TagFolder = mdlGlobal.becalls.SearchFolder(New Integer() {lParent}, "N", sFolderName, "", "", "", "", "", "", "N", Nothing)
-        Assert.NotNull(oFound)
-        Return mdlGlobal.becalls.GetFolderProp("", oFound.Single().FolderId, 0, "Y")
-    End Function
-
-    Private Function Value(ByVal oFields() As TagIndex, ByVal sField As String) As String
-        Return oFields.Single(Function(x) x.sIndexName = sField).sIndexValue
-    End Function
-
     <Fact>
     Public Sub DocumentsModeRegistersTheDocumentWithItsNameAndValuesInTheChosenFolder()
         Dim lFolderId, lVolume As Integer

@@ -27,15 +27,6 @@ Public Class ImportCsvTests
         GetType(frmCSVImport).GetField("linkinfoValues", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oForm, oLink)
     End Sub
 
-    Private Function Folder(ByVal lParent As Integer, ByVal sFolderName As String) As TagFolder
-        Dim oFound() As TagFolder = mdlGlobal.becalls.SearchFolder(New Integer() {lParent}, "N", sFolderName, "", "", "", "", "", "", "N", Nothing)
-        Return mdlGlobal.becalls.GetFolderProp("", oFound.Single().FolderId, 0, "Y")
-    End Function
-
-    Private Function Value(ByVal oFields() As TagIndex, ByVal sField As String) As String
-        Return oFields.Single(Function(x) x.sIndexName = sField).sIndexValue
-    End Function
-
     <Fact>
     Public Sub RowIsStoredInItsFolderWithValuesAndAMissingFileIsLoggedWithItsReason()
         Dim sRoot As String = "I" & Guid.NewGuid().ToString("N")
