@@ -88,6 +88,8 @@ Public Class BackendCalls
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
+            sErrdescription = ex.Message
+            Return -1
         End Try
     End Function
     Friend Function GetUserList() As mdlDataStructure.TagUserList()
@@ -184,12 +186,12 @@ Public Class BackendCalls
         End Try
     End Function
     ''' <summary>
-    ''' DataDefID comes back through the ByRef argument. The return value is the parsed status, or 0
+    ''' DataDefID comes back through the ByRef argument. The return value is the parsed status, or -1
     ''' when Exit Try skips the Return.
     ''' </summary>
     Public Function GetDataDefIDForName(ByVal DataDefName As String, ByRef DataDefID As Integer, ByRef sErrdescription As String) As Integer
+        Dim iStatus As Integer = -1
         Try
-            Dim iStatus As Integer = -1
             Dim sXmlstr As String
 
             sXmlstr = XmlGenerator.clsxml.GenrateXMLForGetDataDefIDForName(DataDefName)
@@ -205,15 +207,16 @@ Public Class BackendCalls
         Catch ex As Exception
             Log.WriteLog(ex.Message)
         End Try
+        Return iStatus
     End Function
 
     ''' <summary>
     ''' DataDefId receives the new definition's id through the ByRef argument. The return value is
-    ''' the status.
+    ''' the status, -1 when the server does not answer.
     ''' </summary>
     Public Function AddDataDefinition(ByVal DataDefName As String, ByVal Comment As String, ByRef sErrdescription As String, ByVal udtDataDefField() As mdlDataStructure.TagDataDefField, ByRef DataDefId As Integer) As Integer
+        Dim iStatus As Integer = -1
         Try
-            Dim iStatus As Integer
             Dim sXmlstr As String
 
             sXmlstr = XmlGenerator.clsxml.GenrateXMLForAddDataDefinition(DataDefName, Comment, udtDataDefField)
@@ -229,6 +232,7 @@ Public Class BackendCalls
         Catch ex As Exception
             Log.WriteLog(ex.Message)
         End Try
+        Return iStatus
     End Function
     ''' <summary>
     ''' TotalNoOFRecords and NoOfRecordFteched are Short, so counts above 32767 cannot be held.
@@ -278,6 +282,7 @@ Public Class BackendCalls
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
+            Return -1
         End Try
     End Function
     Public Function GetAncestorList(ByVal FolderID As Integer) As mdlDataStructure.TagFolder()
@@ -521,12 +526,11 @@ Public Class BackendCalls
     End Function
 
     ''' <summary>
-    ''' After Exit Try on an empty response, the function ends without a Return and gives 0, with
-    ''' the message text set.
+    ''' After Exit Try on an empty response, the function gives -1, with the message text set.
     ''' </summary>
     Public Function GetVolumeIDForFolderPath(ByVal FolderPath As String, ByRef VolumeID As Long, ByRef sErrdescription As String) As Long
+        Dim iStatus As Long
         Try
-            Dim iStatus As Long
             Dim sXmlstr As String
             sXmlstr = XmlGenerator.clsxml.GenrateXMLForGetVolumeIDForFolderPath(FolderPath)
             Dim sResult As String
@@ -541,6 +545,7 @@ Public Class BackendCalls
         Catch ex As Exception
             Log.WriteLog(ex.Message)
         End Try
+        Return iStatus
     End Function
     Public Function AssociateDDWithFoldDoc(ByVal objectID As Integer, ByVal Objecttype As String, ByVal DataDefId As Integer, ByRef sErrdescription As String, ByVal udtIndex() As mdlDataStructure.TagIndex, Optional ByVal ObjectName As String = "") As Integer
         Dim iStatus As Integer
@@ -561,6 +566,7 @@ Public Class BackendCalls
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
         End Try
+        Return iStatus
     End Function
 
     Public Function AddUser(ByVal udtUser As mdlDataStructure.TagUserList, ByRef sErrdescription As String) As Integer
@@ -609,6 +615,7 @@ Public Class BackendCalls
             iStatus = -1
             Return iStatus
         End Try
+        Return iStatus
     End Function
     ''' <summary>
     ''' Same flow as BulkUpload, but the server, port, cabinet and user DB id are passed in instead
@@ -713,7 +720,7 @@ Public Class BackendCalls
     Public Function AddDocument(ByRef sErrdescription As String, ByVal FileName As String, ByRef DocProp As mdlDataStructure.TagDocument, ByVal ImageVolumeIndex As Integer) As Integer
         Dim iStatus As Integer
         Dim iDocumentID As Integer
-        Dim iLoginUserID As Integer
+        Dim iLoginUserID As Integer = Me.LoginUserID
         Dim ISIndex As String = ""
         Try
             iStatus = AddDocumentToSMS(FileName, glbSiteId, ImageVolumeIndex, ISIndex, sErrdescription)
@@ -736,9 +743,11 @@ Public Class BackendCalls
             Me.LoginUserID = iLoginUserID
             Return iStatus
         Catch ex As Exception
+            iStatus = -1
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
         End Try
+        Return iStatus
     End Function
 
     ''' <summary>
@@ -796,7 +805,7 @@ Public Class BackendCalls
             ' index into it through the pointer.
             lpJtsidx = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(mdlDataStructure.TagJTSISIndex)))
             ' sPort must hold an integer. Otherwise CInt raises before the native call, and the
-            ' Catch only logs it.
+            ' Catch logs it and returns -1.
             hHold = NGISAddDocument_MT(iReturnValue, sServerAddress, CInt(sPort), cabinetName, ImageVolIndex, FileName, udtDocDBDataTemp, "", lpJtsidx)
 
             ' Both 1 and -6025 from the native call count as success, and the index buffer is read
@@ -821,6 +830,10 @@ Public Class BackendCalls
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
+            sErrDescription = ex.Message
+            Return (-1)
+        Finally
+            Marshal.FreeHGlobal(lpJtsidx)
         End Try
     End Function
 
@@ -859,6 +872,10 @@ Public Class BackendCalls
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
+            sErrDescription = ex.Message
+            Return (-1)
+        Finally
+            Marshal.FreeHGlobal(lpJtsidx)
         End Try
     End Function
     Public Function GetDataDefList(ByVal StartPos As Integer, ByVal FetchCount As Integer, ByVal TotalRecCountFlag As String) As mdlDataStructure.TagDataDef()

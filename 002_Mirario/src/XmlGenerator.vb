@@ -409,16 +409,16 @@ Public Class XmlGenerator
 
             strXML = strXML & "<IncludeSubFolder>" & Trim(IncludeSubFolder) & "</IncludeSubFolder>" & vbCrLf
             If Trim(FolderName) <> "" Then
-                strXML = strXML & "<Name>" & Trim(FolderName) & "</Name>" & vbCrLf
+                strXML = strXML & "<Name>" & System.Security.SecurityElement.Escape(Trim(FolderName)) & "</Name>" & vbCrLf
             End If
 
 
             If Trim(sOwner) <> "" Then
-                strXML = strXML & "<Owner>" & Trim(sOwner) & "</Owner>" & vbCrLf
+                strXML = strXML & "<Owner>" & System.Security.SecurityElement.Escape(Trim(sOwner)) & "</Owner>" & vbCrLf
             End If
 
             If Trim(sAuthor) <> "" Then
-                strXML = strXML & "<Author>" & Trim(sAuthor) & "</Author>" & vbCrLf
+                strXML = strXML & "<Author>" & System.Security.SecurityElement.Escape(Trim(sAuthor)) & "</Author>" & vbCrLf
             End If
 
             If Trim(CreationDateRange) <> "" Then
@@ -445,7 +445,7 @@ Public Class XmlGenerator
                     strXML = strXML & "<DataDefIndex>" & Trim(DDCriteria(i).DDId) & "</DataDefIndex>" & vbCrLf
                     strXML = strXML & "<IndexId>" & Trim(DDCriteria(i).IndexId) & "</IndexId>" & vbCrLf
                     strXML = strXML & "<Operator>" & Trim(DDCriteria(i).Condition) & "</Operator>" & vbCrLf
-                    strXML = strXML & "<IndexValue>" & Trim(DDCriteria(i).Value) & "</IndexValue>" & vbCrLf
+                    strXML = strXML & "<IndexValue>" & System.Security.SecurityElement.Escape(Trim(DDCriteria(i).Value)) & "</IndexValue>" & vbCrLf
                     If i <> maxcriteria - 1 Then
                         strXML = strXML & "<JoinCondition>" & Trim(DDCriteria(i).JoinCondition) & "</JoinCondition>" & vbCrLf
                     Else
@@ -544,7 +544,7 @@ Public Class XmlGenerator
                 strXML = strXML & "<DocumentIndex>" & objectID & "</DocumentIndex>" & vbCrLf
                 strXML = strXML & "<NameLength>255</NameLength>" & vbCrLf
                 If ObjectName <> "" Then
-                    strXML = strXML & "<DocumentName>" & ObjectName & "</DocumentName>" & vbCrLf
+                    strXML = strXML & "<DocumentName>" & System.Security.SecurityElement.Escape(ObjectName) & "</DocumentName>" & vbCrLf
                 End If
                 strXML = strXML & "<DataDefinition>" & vbCrLf
                 If DataDefIndex <> -1 Then
@@ -555,7 +555,7 @@ Public Class XmlGenerator
                         strXML = strXML & "<Field>" & vbCrLf
                         strXML = strXML & "<IndexId>" & udtIndex(j).lIndexId & "</IndexId>" & vbCrLf
                         strXML = strXML & "<IndexType>" & udtIndex(j).sClassType & "</IndexType>" & vbCrLf
-                        strXML = strXML & "<IndexValue>" & udtIndex(j).sIndexValue & "</IndexValue>" & vbCrLf
+                        strXML = strXML & "<IndexValue>" & System.Security.SecurityElement.Escape(udtIndex(j).sIndexValue) & "</IndexValue>" & vbCrLf
                         strXML = strXML & "</Field>" & vbCrLf
                     Next
                     strXML = strXML & "</Fields>" & vbCrLf
@@ -575,7 +575,7 @@ Public Class XmlGenerator
                 strXML = strXML & "<FolderIndex>" & objectID & "</FolderIndex>" & vbCrLf
                 strXML = strXML & "<NameLength>255</NameLength>" & vbCrLf
                 If ObjectName <> "" Then
-                    strXML = strXML & "<FolderName>" & ObjectName & "</FolderName>" & vbCrLf
+                    strXML = strXML & "<FolderName>" & System.Security.SecurityElement.Escape(ObjectName) & "</FolderName>" & vbCrLf
                 End If
                 strXML = strXML & "<DataDefinition>" & vbCrLf
                 If DataDefIndex <> -1 Then
@@ -586,7 +586,7 @@ Public Class XmlGenerator
                         strXML = strXML & "<Field>" & vbCrLf
                         strXML = strXML & "<IndexId>" & udtIndex(j).lIndexId & "</IndexId>" & vbCrLf
                         strXML = strXML & "<IndexType>" & udtIndex(j).sClassType & "</IndexType>" & vbCrLf
-                        strXML = strXML & "<IndexValue>" & udtIndex(j).sIndexValue & "</IndexValue>" & vbCrLf
+                        strXML = strXML & "<IndexValue>" & System.Security.SecurityElement.Escape(udtIndex(j).sIndexValue) & "</IndexValue>" & vbCrLf
                         strXML = strXML & "</Field>" & vbCrLf
                     Next
                     strXML = strXML & "</Fields>" & vbCrLf
@@ -2576,9 +2576,9 @@ Public Class XmlGenerator
             If Trim(sDateLocal) <> "" Then
 
                 If Hour(CDate(sDateLocal)) <> 0 Or Minute(CDate(sDateLocal)) <> 0 Or Second(CDate(sDateLocal)) <> 0 Then
-                    sDBDate = Format(sDateLocal, "yyyy/mm/dd hh:mm:ss")
+                    sDBDate = Format(CDate(sDateLocal), "yyyy/MM/dd HH:mm:ss")
                 Else
-                    sDBDate = Format(sDateLocal, "yyyy/mm/dd")
+                    sDBDate = Format(CDate(sDateLocal), "yyyy/MM/dd")
                 End If
             End If
 

@@ -81,7 +81,9 @@ Public Class BackendCallsTests
         oServer.Connect()
         Assert.Equal(0, mdlGlobal.becalls.AddFolder("D" & Guid.NewGuid().ToString("N"), sErr, iFolder, iVolume, 0))
         Dim udtDoc As New TagDocument With {.DocName = "note", .FolderId = iFolder, .Doctype = "txt", .DocumentSize = 5, .NoOfPages = 1}
+        mdlGlobal.becalls.LoginUserID = 7
         Assert.Equal(0, mdlGlobal.becalls.AddDocument(sErr, sFile, udtDoc, iVolume))
+        Assert.Equal(7, mdlGlobal.becalls.LoginUserID)
         File.Delete(sFile)
         Dim udtProp As TagDocument = mdlGlobal.becalls.GetDocumentProp(sErr, udtDoc.DocumentId, iStatus)
         Assert.Equal("note", udtProp.DocName)
@@ -101,5 +103,48 @@ Public Class BackendCallsTests
         Assert.Equal(-1, mdlGlobal.becalls.DeleteDocumentFromSMS("127.0.0.1", sPort, DocServerFixture.Cabinet, "7#1", sErr))
         Dim udtDoc As New TagDocument With {.DocName = "x", .ISIndex = "7#1"}
         Assert.Equal(-1, mdlGlobal.becalls.BulkUploadForThinClient("127.0.0.1", sPort, DocServerFixture.Cabinet, "1", udtDoc, "A/B", Nothing, Nothing, sErr, iDocId))
+        Assert.Equal(-1, mdlGlobal.becalls.AddDocumentToSMSforThinClient("127.0.0.1", "x", DocServerFixture.Cabinet, "a.tif", 1, 1, "", sErr))
+    End Sub
+
+    ''' <summary>Calls on the shared connection report a server that does not answer, or a port that is no number, as a failure.</summary>
+    <Fact>
+    Public Sub CallsFailWhenTheServerDoesNotAnswer()
+        Dim sErr As String = ""
+        Dim iDocId, iDefId As Integer
+        Dim sFile As String = Path.GetTempFileName()
+        Dim oListener As New TcpListener(IPAddress.Loopback, 0)
+        oListener.Start()
+        Dim sPort As String = CType(oListener.LocalEndpoint, IPEndPoint).Port.ToString()
+        oListener.Stop()
+        Try
+            Mirario.mdlGlobal.Port = sPort
+            Dim udtDoc As New TagDocument With {.DocName = "x", .ISIndex = "7#1"}
+            Assert.Equal(-1, mdlGlobal.becalls.BulkUpload(udtDoc, "A/B", Nothing, Nothing, sErr, iDocId))
+            Assert.Equal(-1, mdlGlobal.becalls.AddDataDefinition("Order", "", sErr, {New TagDataDefField With {.Name = "No", .iIndextype = "S", .Length = 5}}, iDefId))
+            Assert.Equal(-1, mdlGlobal.becalls.AssociateDDWithFoldDoc(1, "F", 1, sErr, {New TagIndex With {.lIndexId = 1, .sClassType = "S", .sIndexValue = "x"}}))
+            Mirario.mdlGlobal.Port = "x"
+            Assert.NotEqual(0, mdlGlobal.becalls.AddDocument(sErr, sFile, udtDoc, 1))
+        Finally
+            Mirario.mdlGlobal.Port = oServer.PortNo.ToString()
+            File.Delete(sFile)
+        End Try
+    End Sub
+
+    ''' <summary>A folder name and data class values with markup characters reach the server as typed; search dates are sent as year/month/day.</summary>
+    <Fact>
+    Public Sub UserTextWithMarkupAndSearchDatesReachTheServer()
+        Dim sErr As String = ""
+        Dim iParent, iChild, iVolume, iStatus, iTotal As Integer
+        oServer.Connect()
+        Assert.Equal(0, mdlGlobal.becalls.AddFolder("M" & Guid.NewGuid().ToString("N"), sErr, iParent, iVolume, 0))
+        Assert.Equal(0, mdlGlobal.becalls.AddFolder("R&D <1>", sErr, iChild, iVolume, iParent))
+        Dim udtHits() As TagFolder = mdlGlobal.becalls.SearchFolder({iParent}, "N", "R&D <1>", "", "", "", "", "", "", "N", Nothing, 1, 10, iTotal)
+        Assert.Equal(iChild, udtHits.Single().FolderId)
+        Dim udtValues() As TagIndex = {New TagIndex With {.lIndexId = 1, .sClassType = "S", .sIndexValue = "A&B"}}
+        Assert.Equal(0, mdlGlobal.becalls.AssociateDDWithFoldDoc(iChild, "F", 1, sErr, udtValues, "Q&A"))
+        Dim udtFolder As TagFolder = mdlGlobal.becalls.GetFolderProp(sErr, iChild, iStatus, "Y")
+        Assert.Equal("Q&A", udtFolder.FolderName)
+        Assert.Equal("A&B", udtFolder.DataFields.Single(Function(f) f.lIndexId = 1).sIndexValue)
+        Assert.Equal("1,2024/03/05,2024/03/07 10:30:00", XmlGenerator.clsxml.FormatDateRange("1,2024-03-05,2024-03-07 10:30"))
     End Sub
 End Class
