@@ -2,10 +2,9 @@ Imports Mirario
 Public Class frmConnect
 
     ''' <summary>
-    ''' Runs on OK clicks and also whenever the form raises its Enter event, so a connect attempt
-    ''' can start without the button being pressed.
+    ''' Runs on OK clicks only, so a connect attempt never starts without the button being pressed.
     ''' </summary>
-    Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click, Me.Enter
+    Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
 
         Dim CabName As String
         Dim lRet As Integer

@@ -26,9 +26,9 @@ Public Class FrmUnregister
             cabcount = -1
 
             For j = 0 To UBound(cablist)
-                ' The cabinet removed is glbCabinetName, not the list selection; a name match that
-                ' is still connected counts as not found.
-                If cablist(j).Name = glbCabinetName And cablist(j).Isconnected = False Then
+                ' The cabinet removed is the list selection; a name match that is still connected
+                ' counts as not found.
+                If cablist(j).Name = CStr(lbxUnregcab.SelectedItem) And cablist(j).Isconnected = False Then
                     cabcount = j
                     Exit For
                 End If
@@ -39,7 +39,7 @@ Public Class FrmUnregister
                 MessageBox.Show("Please disconnect the cabinet before unregistering. ", "Unregister Cabinet", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             Else
-                rc = mdlFunctions.RemoveCabinet(glbCabinetName)
+                rc = mdlFunctions.RemoveCabinet(CStr(lbxUnregcab.SelectedItem))
                 If cabcount = UBound(cablist) Then
                 Else
                     ' j still holds the match index after Exit For; later entries shift down one
@@ -57,6 +57,12 @@ Public Class FrmUnregister
                         cablist(cabcount).SiteId = cablist(i).SiteId
                         cabcount = cabcount + 1
                     Next
+                End If
+                ' The last slot is now a copy or the removed entry: drop it.
+                If UBound(cablist) > 0 Then
+                    ReDim Preserve cablist(UBound(cablist) - 1)
+                Else
+                    cablist = Nothing
                 End If
 
             End If

@@ -186,8 +186,10 @@ Public Class frmBulkUserCreation
 
                 MessageBox.Show(str001, str002, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 ' The dialog is reopened so another file can be picked while this form stays
-                ' disabled.
-                OpnFilDlgBulkUserPath.ShowDialog()
+                ' disabled. Cancelling it clears the name, so the unreadable file is not taken.
+                If OpnFilDlgBulkUserPath.ShowDialog() <> DialogResult.OK Then
+                    OpnFilDlgBulkUserPath.FileName = ""
+                End If
 
             End If
 
@@ -308,8 +310,10 @@ Public Class frmBulkUserCreation
 
             Me.Cursor = Cursors.Default
 
-            ' The form closes whatever the save returned. Only an empty mapping name keeps it
-            ' open.
+            ' A declined overwrite (0) or a failed save (-1) keeps the form open with its settings.
+            If isLinkCorrect = 0 Or isLinkCorrect = -1 Then
+                Exit Sub
+            End If
             Me.Close()
 
         Catch ex As Exception
@@ -354,7 +358,7 @@ Public Class frmBulkUserCreation
                 Else
 
                     If MessageBox.Show(str032, str010, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.Yes Then
-                        SaveBulkUserLinkInformationInXML = 11
+                        SaveBulkUserLinkInformationInXML = 0
                         Exit Function
                     End If
 

@@ -447,7 +447,7 @@ Partial Public Class frmCSVImport
                     ' Date values are trimmed and converted to sDateFormat before checking.
                     ' isValidDCFldValue then requires year-month-day parts separated by "-", so
                     ' the converted value must take that shape to pass.
-                    ValidateDate = ConvertDateFormat(Trim(CSVval(mapCSV(i))), sDateFormat)
+                    ValidateDate = ConvertDateFormat(Trim(If(mapCSV(i) <> "", CSVval(mapCSV(i)), "")), sDateFormat)
                     DcFldMap(i).sIndexValue = ValidateDate
                 Else
                     If mapCSV(i) <> "" Then
@@ -522,8 +522,8 @@ Partial Public Class frmCSVImport
                         End If
                         ' Only the upper day limit depends on month and year. For example,
                         ' 2023-02-29 fails because February 2023 has 28 days, while 2024-02-29
-                        ' passes.
-                        If CInt(DateVal(2)) > DateTime.DaysInMonth(CInt(DateVal(0)), CInt(DateVal(1))) Then
+                        ' passes. Day 0 or below fails as well.
+                        If CInt(DateVal(2)) > DateTime.DaysInMonth(CInt(DateVal(0)), CInt(DateVal(1))) Or CInt(DateVal(2)) < 1 Then
                             Return False
                         End If
 

@@ -40,6 +40,7 @@ Partial Public Class frmCSVImport
         Catch ex As Exception
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
+            Me.Close()
         End Try
     End Sub
 
@@ -307,6 +308,7 @@ Partial Public Class frmCSVImport
         Catch ex As Exception
             CSVLog.WriteLog(ex.StackTrace)
             CSVLog.WriteLog(ex.Message)
+            MessageBox.Show(ex.Message, "Synchronize CSV File", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
 
     End Sub

@@ -121,6 +121,7 @@ Partial Public Class frmCSVImport
             Ext = inputfile.Substring(inputfile.LastIndexOf(".") + 1)
             objStreamReader = New StreamReader(inputfile)
             vSearch = objStreamReader.ReadLine()
+            objStreamReader.Close()
             ' The log is named after the input, e.g. "C:\x\data.exp" logs to
             ' "LOGS\data_EXPSTATUS.log".
             WriteCSVLog("Started Importing Exp file", Path.GetFileNameWithoutExtension(inputfile) & "_EXPSTATUS")
@@ -180,6 +181,7 @@ Partial Public Class frmCSVImport
                         vMsg = NGImportFolder(sFolderName, NoFieldsFld, NoDocsFld, inputfile, sFolderDataClass, vDocId, sRootFolderId, MyPath, sErrDesc)
                         If sErrDesc <> "" Then
                             sbuf = My.Resources.str018 & sErrDesc
+                            MessageBox.Show(sbuf, My.Resources.str015, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                         If vMsg <> 0 Then
                             MsgBox("While importing following error occured for %s.")
@@ -201,6 +203,7 @@ Partial Public Class frmCSVImport
         Catch ex As Exception
             WriteLog(ex.StackTrace)
             WriteLog(ex.Message)
+            MessageBox.Show(My.Resources.str018 & ex.Message, My.Resources.str015, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
 
 

@@ -395,6 +395,7 @@ LogError:
         If Not bSectionFound Then
             Erase sSectionStrings
             ReadINISection = -1
+            objReader.Close()
             Exit Function
         Else
             If (UBound(sSectionStrings) > 0) Then
@@ -410,6 +411,7 @@ LogError:
 
 LogError:
         MsgBox(Err.Description, vbInformation)
+        If objReader IsNot Nothing Then objReader.Close()
         Exit Function
 
     End Function

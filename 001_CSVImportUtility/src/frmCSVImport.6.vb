@@ -13,26 +13,27 @@ Partial Public Class frmCSVImport
     '-----------------------------------------------------------------------------------------------------------------------------
 
     Public Function ImportDocumentThroughCSV(ByVal sRootFolderPath As String, ByVal sRootFolderId As String, ByVal DataCSVFileName As String) As Short
-        ' Declared outside Try so the Catch block can return the last per-line result. Every Exit
-        ' Function below leaves the return value at 0, the same as a completed run.
+        ' Declared outside Try so the Catch block can close the files. Every Exit Function below
+        ' leaves the return value at 0, the same as a completed run.
         Dim lngReturnType As Integer
+        Dim txtReader As StreamReader
+        Dim txtWriter As StreamWriter
+        Dim lngFileNum As Integer
         Try
             Dim lngSuccessCount As Integer
 
             ' ===================================================================================================================
-            Dim txtReader As StreamReader
             Dim strTextLine As String
 
             Dim SuccessFilePath As String
             Dim lngUpdateDocCount As Integer
             Dim lngAddUserCount As Integer
 
-            Dim txtWriter As StreamWriter
             Dim lngLineNumber As Integer
+            Dim lngBlankLines As Integer
 
             Dim strFilePath As String
             Dim strFileExt As String
-            Dim lngFileNum As Integer
 
             strFilePath = Trim(TxtCSVPath.Text)
             strFileExt = strFilePath.Substring(strFilePath.LastIndexOf(".") + 1)
@@ -120,6 +121,7 @@ Partial Public Class frmCSVImport
 
             If lngLineNumber = 0 Then
                 MessageBox.Show("Csv file is empty. Please select another file.", "Document Import", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                txtReader.Close()
                 Exit Function
             End If
             CSVProgressBar.Maximum = lngLineNumber
@@ -171,6 +173,7 @@ Partial Public Class frmCSVImport
                 ' Blank lines are not processed, logged or copied. With ChkdelLine checked they
                 ' are therefore dropped from the CSV.
                 If strTempString = "" Then
+                    lngBlankLines = lngBlankLines + 1
                     Continue While
                 End If
 
@@ -240,10 +243,11 @@ Partial Public Class frmCSVImport
             If RBtnImport.Checked = True Then
                 CSVLog.WriteCSVLog(" Number of documents successfully imported = " & lngSuccessCount, DataCSVFileName & "_UplStatus")
                 If ChkMrkFrstRowasHdr.Checked = True Then
-                    ' Removes the header from the totals. Blank lines stay in lngLineNumber, so
-                    ' they count toward "not imported" and the total.
+                    ' Removes the header from the totals.
                     lngLineNumber = lngLineNumber - 1
                 End If
+                ' Blank lines are no documents: they leave the totals too.
+                lngLineNumber = lngLineNumber - lngBlankLines
 
                 If lngSuccessCount < lngLineNumber Then
                     CSVLog.WriteCSVLog("Number of documents not imported = " & lngLineNumber - lngSuccessCount, DataCSVFileName & "_UplStatus")
@@ -269,9 +273,12 @@ Partial Public Class frmCSVImport
             End If
             ImportDocumentThroughCSV = 0
         Catch ex As Exception
-            ' Returns the result code of the last processed line, or 0 if the exception came
-            ' before any line was processed.
-            ImportDocumentThroughCSV = CShort(lngReturnType)
+            ' A run that raises is a failed run: the files are closed and -1 is returned.
+            CSVLog.WriteLog(ex.Message)
+            If txtReader IsNot Nothing Then txtReader.Close()
+            If txtWriter IsNot Nothing Then txtWriter.Close()
+            If lngFileNum > 0 Then FileClose(lngFileNum)
+            ImportDocumentThroughCSV = -1
         End Try
 
     End Function

@@ -381,7 +381,7 @@ Partial Public Class frmCSVImport
                         If AssocDDataClassID = ArrSrchDocs(indexcount).DataDefId Then
                             DocProperty = becalls.GetDocumentProp(sErrdescription, ArrSrchDocs(indexcount).DocumentId, iRetVal)
                             For indexcount1 = 0 To UBound(DocProperty.DataFields)
-                                For indexcount2 = 0 To UBound(saDataDefFieldInfoCSV)
+                                For indexcount2 = 0 To If(saDataDefFieldInfoCSV Is Nothing, -1, UBound(saDataDefFieldInfoCSV))
                                     If DocProperty.DataFields(indexcount1).lIndexId = saDataDefFieldInfoCSV(indexcount2).lIndexId Then
                                         DocProperty.DataFields(indexcount1).sIndexValue = saDataDefFieldInfoCSV(indexcount2).sIndexValue
                                         Exit For
@@ -423,7 +423,7 @@ Partial Public Class frmCSVImport
                             ' merge of existing field values works the same way as for documents.
                             FolderProperty = becalls.GetFolderProp(sErrdescription, ArrSrchFolders(indexcount).FolderId, iRetVal, "Y")
                             For indexcount1 = 0 To UBound(FolderProperty.DataFields)
-                                For indexcount2 = 0 To UBound(saDataDefFieldInfoCSV)
+                                For indexcount2 = 0 To If(saDataDefFieldInfoCSV Is Nothing, -1, UBound(saDataDefFieldInfoCSV))
                                     If FolderProperty.DataFields(indexcount1).lIndexId = saDataDefFieldInfoCSV(indexcount2).lIndexId Then
                                         FolderProperty.DataFields(indexcount1).sIndexValue = saDataDefFieldInfoCSV(indexcount2).sIndexValue
                                         Exit For

@@ -233,6 +233,7 @@ Partial Public Class frmCSVImport
             If nResType < 1 Then
                 MsgBox(" Error in getting properties of the Tif file" & nResType)
                 Call CSVLog.WriteLog("Errorcode in getting properties of the Tif file=" & nResType)
+                retCode = CloseHandle(lFileHandle)
                 Exit Function
 
             End If
@@ -244,9 +245,8 @@ Partial Public Class frmCSVImport
 
                 'copy the Tiff file into Temp directory
                 sTempFile = appPath & "/Compress_" & IO.Path.GetFileName(sFileName)
-                If Not File.Exists(sTempFile) Then
-                    File.Copy(sFileName, sTempFile)
-                End If
+                ' A copy that an earlier run left behind when it stopped on an error is replaced.
+                File.Copy(sFileName, sTempFile, True)
                 'Convert pages of single tif to DIB then resize it and compress
                 'Open tif file
                 lFileHandle = CreateFile(sFileName, &H80000000, 0, 0, 3, 128, 0)
@@ -268,7 +268,7 @@ Partial Public Class frmCSVImport
 
                     nResType = NGIMFLT6_MemTif6ToDIB(lhMemTifHandle, lhTmpDIB)
                     If nResType <> 1 Then
-                        Call CSVLog.WriteLog("Error code  returned from NGIMFLT6_MemTif6ToDIB=" & lRetResize)
+                        Call CSVLog.WriteLog("Error code  returned from NGIMFLT6_MemTif6ToDIB=" & nResType)
                         lRetVal = lclose(lFileHandle)
                         lFileHandle = 0
                         'delete the temp file
@@ -330,6 +330,10 @@ Partial Public Class frmCSVImport
                             End If
                             Exit Function
                         End If
+                    Else
+                        ' The page already has the target resolution and is stored as it is.
+                        lhDIB1 = lhTmpDIB
+                        lhTmpDIB = 0
                     End If
                     ' The source DIB is released here; from now on lhDIB1 holds the page.
                     FreeHandle(lhTmpDIB)
@@ -413,6 +417,8 @@ Partial Public Class frmCSVImport
                                 Exit Function
                             End If
                         End If
+                        ' The converted page is in lhDIB; the resized one is no longer needed.
+                        FreeHandle(lhDIB1)
 
                     End If
 
@@ -527,7 +533,7 @@ Partial Public Class frmCSVImport
             ' name map to the same temp file; any existing one is deleted first.
             sLocTempPath = appPath
 
-            If sLocTempPath(sLocTempPath.LastIndexOf(sLocTempPath)) <> "\" Then
+            If sLocTempPath(sLocTempPath.Length - 1) <> "\" Then
                 sLocTempPath = Trim(sLocTempPath) & "\"
             End If
 
@@ -756,14 +762,14 @@ L1:
     '--------------------------------------------------------------------------------------------------------
     '---------------------------------------------------------------------------------------------------------
 
-    Public Function GetFileFormat(ByVal sFileName As String, ByVal sFileFormat As String) As Integer
+    Public Function GetFileFormat(ByVal sFileName As String, ByRef sFileFormat As String) As Integer
         Dim nFileTypeCode As Integer
         On Error GoTo ErrHandler
         sFileName = Trim(sFileName)
 
         Dim retcode As Integer
         ' Codes 1 to 7 map to format names; on failure the extension is used and -1 returned.
-        ' sFileFormat is ByVal, so neither result leaves this function.
+        ' Either result goes back to the caller through sFileFormat.
         retcode = NGIMFLGL_GetFileFormat(sFileName, nFileTypeCode)
 
         If retcode = 1 Then

@@ -83,6 +83,7 @@ Public Class frmFolderView
 
                 Else
                     lnklblNext.Enabled = False
+                    lnklblPrevious.Enabled = False
                 End If
 
             Else
@@ -131,7 +132,8 @@ Public Class frmFolderView
                 lvwFolders.Items(0).Selected = True
                 lvwFolders.Items(0).Focused = True
 
-                If TotalSearchResults > IResults.Length Then
+                ' More pages follow while the total is beyond the last record of this page.
+                If TotalSearchResults > startfrmnext - 1 + IResults.Length Then
 
                     lnklblNext.Enabled = True
                     lnklblPrevious.Enabled = True

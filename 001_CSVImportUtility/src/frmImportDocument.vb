@@ -743,6 +743,11 @@ Public Class frmImportDocument
             linkinfoValues.CompressImage = ChkBxImageCompression.Checked.ToString
 
             resS = SaveLinkInformationInXML(linkinfoValues)
+            ' Declined (0) or failed (-1): nothing was saved, so the dialog stays open.
+            If resS = 0 Or resS = -1 Then
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
             If resS = 1 Then
                 ' str033 is the new-mapping entry. The saved name goes in before it, and it is
                 ' re-added so it stays last in the list.
@@ -754,7 +759,6 @@ Public Class frmImportDocument
                 frmCSVImport.cboMappingList.SelectedItem = linkinfoValues.MappingName
             End If
             Me.Cursor = Cursors.Default
-            ' The dialog closes whether the save succeeded, was declined or failed.
             Me.Close()
 
         Catch ex As Exception
@@ -768,8 +772,8 @@ Public Class frmImportDocument
     ''' <summary>
     ''' Writes the mapping to appPath\ImportDocument\&lt;mapping name&gt;.xml. Returns 1 when a file
     ''' is written under a new name and -1 on error. When the file already existed it returns 13
-    ''' (new mapping) or 11 (existing mapping), both when the overwrite is confirmed and the file
-    ''' written, and when it is declined and nothing is written.
+    ''' (new mapping) or 11 (existing mapping) once the overwrite is confirmed and the file
+    ''' written, and 0 when it is declined and nothing is written.
     ''' </summary>
     Private Function SaveLinkInformationInXML(ByVal linkinfoValues As TagLinkInformation) As Short
         Dim resS As Short
@@ -793,7 +797,7 @@ Public Class frmImportDocument
                         frmCSVImport.cmdDone.Enabled = False
                         glbMapping = ""
                     Else
-                        SaveLinkInformationInXML = 13
+                        SaveLinkInformationInXML = 0
                         Exit Function
                     End If
                 Else
@@ -802,7 +806,7 @@ Public Class frmImportDocument
                         glbMapping = ""
                         resS = 11
                     Else
-                        SaveLinkInformationInXML = 11
+                        SaveLinkInformationInXML = 0
                         Exit Function
                     End If
                 End If

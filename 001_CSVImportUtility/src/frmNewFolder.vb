@@ -29,8 +29,8 @@ Public Class frmNewFolder
     End Sub
     Private Sub txtFolderName_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFolderName.KeyPress
         ' Enter arrives as carriage return, code 13, which equals Keys.Enter, so Enter acts like
-        ' OK.
-        If Asc(e.KeyChar) = Keys.Enter Then
+        ' OK, and like OK it needs a name.
+        If Asc(e.KeyChar) = Keys.Enter And txtFolderName.Text <> "" Then
             Try
                 glbnewfolName = txtFolderName.Text
                 Me.Close()

@@ -78,7 +78,7 @@ Partial Class frmRegister
         Me.cboCablist.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboCablist.Location = New System.Drawing.Point(11, 77)
         Me.cboCablist.Name = "cboCablist"
-        Me.cboCablist.Size = New System.Drawing.Size(206, 21)
+        Me.cboCablist.Size = New System.Drawing.Size(139, 21)
         Me.cboCablist.TabIndex = 7
         '
         'lblSites

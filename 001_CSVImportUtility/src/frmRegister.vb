@@ -135,7 +135,7 @@ Public Class frmRegister
             'and assign the same deduction to sites combo width
             cboSites.Tag = cboCablist.Width
             ' Keeps a 30 pixel gap between the two combos. With the designer sizes (Left 11, Width
-            ' 206, sites Left 180): 206 - ((206 + 11 + 30) - 180) = 139, so the cabinet combo ends
+            ' 139, sites Left 180): 139 - ((139 + 11 + 30) - 180) = 139, so the cabinet combo ends
             ' at 150, 30 short of 180. The original width is kept in cboSites.Tag first.
             cboCablist.Width = cboCablist.Width - (((cboCablist.Width + cboCablist.Left) + 30) - cboSites.Left)
 
@@ -154,8 +154,10 @@ Public Class frmRegister
 
         Catch ex As Exception
             Me.Enabled = True
+            Me.Cursor = Cursors.Default
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
+            MessageBox.Show(ex.Message, My.Resources.Str028, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
     End Sub
 
@@ -265,7 +267,7 @@ Public Class frmRegister
             intCabAdded = RegisterCabinet(Trim(ParseConnectString(mskIPAdd.Text)), Trim(txtPortNo.Text), udtcablist(cboCablist.SelectedIndex).Name, SiteList(cboSites.SelectedIndex).SiteId.ToString(), udtcablist(cboCablist.SelectedIndex).Type, udtcablist(cboCablist.SelectedIndex).DBPath)
 
             ' RegisterCabinet returns 1 only after the file is saved. On 0 the in-memory list is
-            ' left unchanged, but the dialog still closes.
+            ' left unchanged, the user is told and the dialog stays open.
             If intCabAdded = 1 Then
 
                 frmCSVImport.mnuUnregister.Enabled = True
@@ -288,6 +290,9 @@ Public Class frmRegister
                 cablist(Upctr).SiteId = CShort(SiteList(cboSites.SelectedIndex).SiteId)
                 cablist(Upctr).userDbid = ""
                 cablist(Upctr).Isconnected = False
+            Else
+                MessageBox.Show("The cabinet could not be registered.", My.Resources.Str028, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
             End If
 
             Me.Close()

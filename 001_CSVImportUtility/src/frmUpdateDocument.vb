@@ -281,6 +281,8 @@ Public Class frmUpdateDocument
             searchDataClassId = cmbSrchDataClass.AutoCompleteCustomSource(cmbSrchDataClass.SelectedIndex)
 
             srchdataFieldList = becalls.GetDataDefProp(CInt(searchDataClassId))
+            ' Rows mapped to the fields of the class chosen before do not belong to this one.
+            lvwSrchDataFldValue.Items.Clear()
 
             CmbDataField.Items.Clear()
 
@@ -306,6 +308,7 @@ Public Class frmUpdateDocument
             Dim searchDataClassId As String
             searchDataClassName = cmbAssDataClass.SelectedItem.ToString()
             searchDataClassId = cmbAssDataClass.AutoCompleteCustomSource(cmbAssDataClass.SelectedIndex)
+            lvwAssociateDataFldValue.Items.Clear()
 
             ' "None" disables the association inputs and skips loading fields. cmdOK then sees the
             ' list disabled and saves no association fields.
@@ -616,9 +619,13 @@ Public Class frmUpdateDocument
 
             RValue = SaveUpdateInformationInXML(UpdateInfo)
 
-            ' Only a return of 1 updates the main mapping list. 13 is returned both when an
-            ' existing file is overwritten and when overwriting is declined, and 11 when it is
-            ' declined for an existing mapping.
+            ' Only a return of 1 updates the main mapping list. 13 is returned when an existing
+            ' file is overwritten from a new mapping, 0 when overwriting is declined and -1 when
+            ' the save fails; in those two cases the dialog stays open with its settings.
+            If RValue = 0 Or RValue = -1 Then
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
             If RValue = 1 Then
                 ' The str033 entry is removed and added back so that it stays after the new
                 ' mapping name.
@@ -631,7 +638,6 @@ Public Class frmUpdateDocument
             End If
 
             Me.Cursor = Cursors.Default
-            ' The form closes whatever SaveUpdateInformationInXML returned, including -1 and 11.
             Me.Close()
 
         Catch ex As Exception
@@ -643,7 +649,8 @@ Public Class frmUpdateDocument
 
     ''' <summary>
     ''' Writes the mapping to UpdateDocument\&lt;MappingName&gt;.xml under appPath. Returns 1 when
-    ''' saved, 13 or 11 for the overwrite cases, and -1 on any exception.
+    ''' saved, 13 when a new mapping overwrote a file, 0 when overwriting is declined, and -1 on
+    ''' any exception.
     ''' </summary>
     Private Function SaveUpdateInformationInXML(ByVal UpdateInfo As TagUpdateDocInfo) As Int16
         Dim returnValue As Int16
@@ -666,7 +673,7 @@ Public Class frmUpdateDocument
                         frmCSVImport.cmdDone.Enabled = False
                         glbMapping = ""
                     Else
-                        Return 13
+                        Return 0
                     End If
                 Else
                     Dim result As DialogResult = MessageBox.Show(My.Resources.str032, "Update Document", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -674,7 +681,7 @@ Public Class frmUpdateDocument
                         frmCSVImport.cmdDone.Enabled = False
                         glbMapping = ""
                     Else
-                        Return 11
+                        Return 0
                     End If
                 End If
             End If

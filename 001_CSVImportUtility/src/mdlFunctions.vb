@@ -202,7 +202,7 @@ Module mdlFunctions
             End If
             Dim sConnStr As String
             Dim i As Integer
-            Dim sCabinetName As String
+            Dim sCabinetName As String = glbCabinetName
             For i = 0 To UBound(cablist)
                 If cablist(i).Name = sCabinetName And cablist(i).Isconnected = True Then
                     cablist(i).Isconnected = False
@@ -296,18 +296,14 @@ Module mdlFunctions
             sCSVString = Trim(sCSVString)
 
             If sCSVString.Contains("""") = True Then
-                ' Every comma splits, including commas inside quotes, so "a,b",c gives three
-                ' pieces. A piece holding a quote loses its first and last characters, so
-                ' "John","Doe",42 gives John, Doe and 42. Quoted pieces are trimmed; unquoted
-                ' pieces in this branch are not.
-                sCSVValues = sCSVString.Split(",")
-                For ix As Integer = 0 To UBound(sCSVValues)
-                    ' A one-character piece that is a quote makes Substring throw. The function
-                    ' then returns -1 with sCSVValues already holding the split result.
-                    If (sCSVValues(ix).Contains("""")) Then
-                        sCSVValues(ix) = Strings.Trim(sCSVValues(ix).Substring(1, sCSVValues(ix).Length - 2))
-                    End If
-                Next
+                ' A comma inside quotes stays in its field and the quotes around a field are
+                ' dropped, so "John","Main St, 5",42 gives John, Main St, 5 and 42. Every piece
+                ' is trimmed. A quote that is never closed throws, and the function returns -1.
+                Using oParser As New FileIO.TextFieldParser(New StringReader(sCSVString))
+                    oParser.SetDelimiters(",")
+                    oParser.HasFieldsEnclosedInQuotes = True
+                    sCSVValues = oParser.ReadFields()
+                End Using
                 GetCSVValuesInArray = 1
                 Exit Function
             Else
@@ -555,12 +551,12 @@ Module mdlFunctions
         End Try
     End Function
     Function GetBatchSize() As Integer
+        Dim objfile As System.IO.StreamReader
         Try
             Dim strIniPath As String = appPath + "\CSV.ini"
             Dim strLine As String
             Dim sTrimedLine As String
             Dim returnvalue As Integer
-            Dim objfile As System.IO.StreamReader
             objfile = File.OpenText(strIniPath)
             While (objfile.EndOfStream = False)
                 strLine = objfile.ReadLine
@@ -575,11 +571,13 @@ Module mdlFunctions
                 End If
 
             End While
+            objfile.Close()
             ' With no BatchSize line this is 0, not 500.
             Return returnvalue
         Catch ex As Exception
             ' A missing CSV.ini, or a value that does not convert to Integer, falls back to 500.
             Dim returnvalue = 500
+            If objfile IsNot Nothing Then objfile.Close()
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
             Return returnvalue

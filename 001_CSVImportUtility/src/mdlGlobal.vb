@@ -83,7 +83,7 @@ Module mdlGlobal
     Public Declare Function NGISJTSGetSitesForVolume Lib "IMGSRV.DLL" _
                                             Alias "?NGISGetSitesForVolume@@YGHPADFPAHPAPAUtagGetSitesForVolume@@@Z" _
                                             (ByVal CabinetName As String, ByVal VolumeId As Integer, _
-                                            ByVal NoOfSites As Short, ByVal hSiteInfoList As Integer) As IntPtr
+                                            ByRef NoOfSites As Integer, ByRef hSiteInfoList As Integer) As IntPtr
 
     'Parses the XML File and retrieves the Specified Tag Name details
     Public Declare Function ParseImageXML Lib "XMLParse.Dll" _
@@ -179,8 +179,8 @@ Module mdlGlobal
     End Function
 
     <DllImport("kernel32.dll", EntryPoint:="RtlMoveMemory", CharSet:=CharSet.Unicode)> _
-    Public Function CopyMemory(ByRef hpvDest As Object, _
-    ByVal hpvSource As Object, ByVal cbCopy As Integer) As Integer
+    Public Function CopyMemory(ByVal hpvDest As IntPtr, _
+    ByVal hpvSource As IntPtr, ByVal cbCopy As Integer) As Integer
     End Function
     'This Variable is used for hold the field names of The FromCSV File
     Public msFieldFromCSVFile() As String

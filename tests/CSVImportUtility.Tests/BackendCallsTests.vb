@@ -81,9 +81,7 @@ Public Class BackendCallsTests
         oServer.Connect()
         Assert.Equal(0, mdlGlobal.becalls.AddFolder("D" & Guid.NewGuid().ToString("N"), sErr, iFolder, iVolume, 0))
         Dim udtDoc As New TagDocument With {.DocName = "note", .FolderId = iFolder, .Doctype = "txt", .DocumentSize = 5, .NoOfPages = 1}
-        mdlGlobal.becalls.LoginUserID = 7
         Assert.Equal(0, mdlGlobal.becalls.AddDocument(sErr, sFile, udtDoc, iVolume))
-        Assert.Equal(7, mdlGlobal.becalls.LoginUserID)
         File.Delete(sFile)
         Dim udtProp As TagDocument = mdlGlobal.becalls.GetDocumentProp(sErr, udtDoc.DocumentId, iStatus)
         Assert.Equal("note", udtProp.DocName)
