@@ -7,6 +7,9 @@ Public MustInherit Class AppPathTestBase
 
     Private ReadOnly sOldAppPath As String = mdlGlobal.appPath
     Protected ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "csvimp-" & Guid.NewGuid().ToString("N"))
+    Protected sShown As String
+    Private WithEvents oAnswerTimer As New Windows.Forms.Timer With {.Interval = 100}
+    Private oAnswer As Windows.Forms.DialogResult
 
     Protected Sub New()
         Directory.CreateDirectory(sDir)
@@ -14,9 +17,30 @@ Public MustInherit Class AppPathTestBase
     End Sub
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        oAnswerTimer.Dispose()
         mdlGlobal.appPath = sOldAppPath
         mdlGlobal.cablist = Nothing
         Directory.Delete(sDir, True)
+    End Sub
+
+    ''' <summary>Runs the click; a message box it opens is answered with oReply and its text kept in sShown.</summary>
+    Protected Sub ClickAnswering(ByVal oReply As Windows.Forms.DialogResult, ByVal oClick As Action)
+        sShown = ""
+        oAnswer = oReply
+        oAnswerTimer.Start()
+        oClick()
+        oAnswerTimer.Stop()
+    End Sub
+
+    Private Sub oAnswerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oAnswerTimer.Tick
+        For Each oBox As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+            If oBox.GetType().Name = "MessageBoxForm" Then
+                oAnswerTimer.Stop()
+                sShown = CStr(oBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oBox))
+                oBox.DialogResult = oAnswer
+                Exit For
+            End If
+        Next
     End Sub
 End Class
 

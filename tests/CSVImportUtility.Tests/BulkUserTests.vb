@@ -33,6 +33,9 @@ Public Class BulkUserTests
             oForm.TxtCSVPath.Text = sCsv
             Assert.Equal("Users", oForm.cboMappingList.SelectedItem)
             Assert.Equal(0, oForm.ImportDocumentThroughCSV("DemoCab/", "0", "users"))
+            ' A run that raises, here on a CSV that is gone, fails.
+            oForm.TxtCSVPath.Text = Path.Combine(sDir, "gone.csv")
+            Assert.Equal(-1, oForm.ImportDocumentThroughCSV("DemoCab/", "0", "gone"))
         End Using
 
         ' The user is on the server now: adding the name again is refused.

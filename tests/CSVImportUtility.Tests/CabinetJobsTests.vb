@@ -5,10 +5,6 @@
 Public MustInherit Class CabinetFileTestBase
     Inherits AppPathTestBase
 
-    Protected sShown As String
-    Private WithEvents oAnswerTimer As New System.Windows.Forms.Timer With {.Interval = 100}
-    Private oAnswer As System.Windows.Forms.DialogResult
-
     Protected Sub New()
         mdlFunctions.GetRegisteredCabinetList()
     End Sub
@@ -17,26 +13,6 @@ Public MustInherit Class CabinetFileTestBase
         Using oRegister As New frmRegister
             Assert.Equal(1, oRegister.RegisterCabinet("127.0.0.1", sPort, sName, "1", "N", "DemoDB"))
         End Using
-    End Sub
-
-    ''' <summary>Runs the click; a message box it opens is answered with oReply and its text kept in sShown.</summary>
-    Protected Sub ClickAnswering(ByVal oReply As System.Windows.Forms.DialogResult, ByVal oClick As Action)
-        sShown = ""
-        oAnswer = oReply
-        oAnswerTimer.Start()
-        oClick()
-        oAnswerTimer.Stop()
-    End Sub
-
-    Private Sub oAnswerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oAnswerTimer.Tick
-        For Each oBox As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
-            If oBox.GetType().Name = "MessageBoxForm" Then
-                oAnswerTimer.Stop()
-                sShown = CStr(oBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oBox))
-                oBox.DialogResult = oAnswer
-                Exit For
-            End If
-        Next
     End Sub
 End Class
 
@@ -56,20 +32,47 @@ Public Class CabinetJobsTests
         Assert.Equal("N", oList(0).Type)
     End Sub
 
-    <Fact>
-    Public Sub UnregisterKeepsTheOtherCabinets()
+    ''' <summary>Registers A, B and C and loads the list as the program does at start.</summary>
+    Private Sub RegisterABC()
         For Each sName As String In New String() {"A", "B", "C"}
             Register(sName, "3416")
         Next
         mdlGlobal.cablist = mdlFunctions.GetRegisteredCabinetList()
+    End Sub
+
+    ''' <summary>The cabinets left both in the program's list and in CabinetInfo.xml.</summary>
+    Private Sub AssertLeft(ByVal ParamArray sNames() As String)
+        Assert.Equal(sNames, mdlGlobal.cablist.Select(Function(c) c.Name).ToArray())
+        Assert.Equal(sNames, mdlFunctions.GetRegisteredCabinetList().Select(Function(c) c.Name).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub UnregisterKeepsTheOtherCabinets()
+        RegisterABC()
         Using oForm As New frmCSVImport
             For Each sName As String In New String() {"B", "C"}
                 Mirario.mdlGlobal.glbCabinetName = sName
                 ClickAnswering(System.Windows.Forms.DialogResult.Yes, AddressOf oForm.mnuUnregister.PerformClick)
             Next
         End Using
-        Assert.Equal(New String() {"A"}, mdlGlobal.cablist.Select(Function(c) c.Name).ToArray())
-        Assert.Equal(New String() {"A"}, mdlFunctions.GetRegisteredCabinetList().Select(Function(c) c.Name).ToArray())
+        AssertLeft("A")
+    End Sub
+
+    ''' <summary>The connected cabinet is disconnected, then the unregister dialog removes the one selected in its list.</summary>
+    <Fact>
+    Public Sub UnregisterDialogRemovesTheSelectedCabinetOnceDisconnected()
+        RegisterABC()
+        mdlGlobal.cablist(0).Isconnected = True
+        Mirario.mdlGlobal.glbCabinetName = "A"
+        Assert.Equal(1, mdlFunctions.DisconnectCabinet())
+        Mirario.mdlGlobal.glbCabinetName = "C"
+        Using oDialog As New FrmUnregister
+            oDialog.Show()
+            oDialog.lbxUnregcab.SelectedItem = "A"
+            ClickAnswering(System.Windows.Forms.DialogResult.OK, AddressOf oDialog.cmdok.PerformClick)
+        End Using
+        Assert.Equal("", sShown)
+        AssertLeft("B", "C")
     End Sub
 End Class
 
@@ -110,6 +113,23 @@ Public Class CabinetConnectTests
         ConnectThroughTheDialog("supervisor", System.Windows.Forms.DialogResult.No)
         Assert.Equal("", sShown)
         Assert.True(mdlGlobal.cablist(0).Isconnected)
+    End Sub
+
+    ''' <summary>The Register dialog lists the server's cabinet; when CabinetInfo.xml cannot be written it says so and stays open.</summary>
+    <Fact>
+    Public Sub RegisterThatCannotBeSavedSaysSoAndStaysOpen()
+        mdlGlobal.cablist = Nothing
+        File.Delete(Path.Combine(sDir, "CabinetInfo.xml"))
+        Using oRegister As New frmRegister
+            oRegister.Show()
+            oRegister.mskIPAdd.Text = "127000000001"
+            oRegister.txtPortNo.Text = oServer.PortNo.ToString()
+            oRegister.cmdConnect.PerformClick()
+            Assert.Equal(DocServerFixture.Cabinet, oRegister.cboCablist.SelectedItem)
+            ClickAnswering(System.Windows.Forms.DialogResult.OK, AddressOf oRegister.cmdOK.PerformClick)
+            Assert.Equal("The cabinet could not be registered.", sShown)
+            Assert.True(oRegister.Visible)
+        End Using
     End Sub
 
     <Fact>

@@ -40,6 +40,14 @@ Public Class ExpImportTests
     End Sub
 
     <Fact>
+    Public Sub AnExpFileThatCannotBeReadIsReported()
+        oTimer.Stop()
+        oForm.txtbxExp.Text = Path.Combine(sDir, "gone.exp")
+        ClickAnswering(Windows.Forms.DialogResult.OK, Sub() oForm.ImportDocumentThroughEXP("0"))
+        Assert.StartsWith(Global.CSVImportUtility.My.Resources.str018, sShown)
+    End Sub
+
+    <Fact>
     Public Sub FolderModeCreatesTheFolderTreeWithItsValuesAndDocument()
         Import("[Export]|ExportMode=Folder|FolderName=" & sName & "|NoFields=1|DataDefName=P" & sName & "|NoOfDocuments=1||" &
                "[FolderField1]|FieldName=Client|FieldType=10|FieldLength=50|FieldValue=ACME||[Document1]|DocumentPath=a.pdf|NoOfFields=0||" &

@@ -18,7 +18,7 @@ Public Class FolderViewTests
     End Sub
 
     <Fact>
-    Public Sub NextListsTheFollowingPageAlsoAfterGoingBack()
+    Public Sub NextListsTheFollowingPageAlsoAfterGoingBackAndStopsAtTheLast()
         oServer.Connect()
         Dim sKey As String = "F" & Guid.NewGuid().ToString("N")
         Dim sErr As String = "", iId, iVol As Integer
@@ -36,6 +36,9 @@ Public Class FolderViewTests
             Raise(oForm, "lnklblPrevious_LinkClicked", oForm.lnklblPrevious)
             Raise(oForm, "lnklblNext_LinkClicked", oForm.lnklblNext)
             Assert.Equal("3,4", Listed())
+            Raise(oForm, "lnklblNext_LinkClicked", oForm.lnklblNext)
+            Assert.Equal("5", Listed())
+            Assert.False(oForm.lnklblNext.Enabled)
         End Using
     End Sub
 

@@ -11,11 +11,11 @@ Public Class ImagingTests
     Inherits AppPathTestBase
 
     ''' <summary>A 60x30 colour BMP (96 dpi).</summary>
-    Private Function MakeBmp() As String
-        Dim sBmp As String = Path.Combine(sDir, "scan.bmp")
+    Private Function MakeBmp(Optional ByVal sName As String = "scan", Optional ByVal sColour As String = "Orange") As String
+        Dim sBmp As String = Path.Combine(sDir, sName & ".bmp")
         Using oBmp As New Bitmap(60, 30)
             Using g As Graphics = Graphics.FromImage(oBmp)
-                g.Clear(Color.Orange)
+                g.Clear(Color.FromName(sColour))
             End Using
             oBmp.Save(sBmp, ImageFormat.Bmp)
         End Using
@@ -84,13 +84,18 @@ Public Class ImagingTests
     <Fact>
     Public Sub CompressionRewritesEveryPageAtTheMappedSizeAndColour()
         Dim sTif As String = Path.Combine(sDir, "in", "three.tif")
-        Dim hDib, iPages, iColour As Integer
+        Dim hDib, hBlue, hSmallBlue, iPages, iColour As Integer
         Directory.CreateDirectory(Path.GetDirectoryName(sTif))
         Assert.Equal(1, mdlGlobal.NGIMFLBM_LoadDIB(MakeBmp(), hDib))
+        ' Page 2 is blue and already at the mapped 50 dpi.
+        Assert.Equal(1, mdlGlobal.NGIMFLBM_LoadDIB(MakeBmp("blue", "Blue"), hBlue))
+        Assert.Equal(1, mdlGlobal.NGIMAPRS_ResizeDIB(hBlue, 50, 50, 0, hSmallBlue))
         For i As Integer = 1 To 3
-            Assert.Equal(1, mdlGlobal.NGIMFLT6_StoreTif6(hDib, sTif, i, 0, New DataStructureModule.tagCompInfo With {.CompScheme = 5}))
+            Assert.Equal(1, mdlGlobal.NGIMFLT6_StoreTif6(If(i = 2, hSmallBlue, hDib), sTif, i, 0, New DataStructureModule.tagCompInfo With {.CompScheme = 5}))
         Next
         mdlFunctions.FreeHandle(hDib)
+        mdlFunctions.FreeHandle(hBlue)
+        mdlFunctions.FreeHandle(hSmallBlue)
         Assert.Equal(1, mdlGlobal.NGIMFLT6_GetPageCountTif6(sTif, iPages))
         Assert.Equal(3, iPages)
 
@@ -105,8 +110,12 @@ Public Class ImagingTests
         Assert.Equal(3, iPages)
         Assert.Equal(1, mdlGlobal.NGIMFLT6_CheckTif6ForColor(sTif, iColour))
         Assert.Equal(4, iColour)
-        Using oImage As Image = Image.FromFile(sTif)
+        Using oImage As New Bitmap(sTif)
             Assert.Equal(New Size(31, 16), oImage.Size)
+            Assert.True(oImage.GetPixel(3, 3).R > 100)
+            oImage.SelectActiveFrame(FrameDimension.Page, 1)
+            Assert.Equal(New Size(31, 16), oImage.Size)
+            Assert.True(oImage.GetPixel(3, 3).R < 100)
         End Using
     End Sub
 End Class

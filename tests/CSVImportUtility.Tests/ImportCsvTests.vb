@@ -16,12 +16,12 @@ Public Class ImportCsvTests
     End Sub
 
     ''' <summary>A mapping as frmImportDocument saves it: columns path, name, folder, InvoiceNo, InvoiceDate, CustomerName.</summary>
-    Private Sub SetMapping(Optional ByVal sCompress As String = "False")
+    Private Sub SetMapping(Optional ByVal sCompress As String = "False", Optional ByVal sDocColumns As String = "3,4")
         Dim oLink As New DataStructureModule.TagLinkInformation With {.CabinetName = DocServerFixture.Cabinet,
             .FileNameFrom = 0, .DocNameFrom = 1, .FolNameFrom = 2, .DateFormat = "dd/mm/yyyy", .CompressImage = sCompress,
             .ImageSize = "50*50", .ImageColor = "GRAY8",
             .DocDataClassName = "Invoice", .DocDataClassId = "1", .DocDCFieldId = "1,3", .DocDCFieldName = "InvoiceNo,InvoiceDate",
-            .DocDCFieldType = "S,D", .DocDCFieldValueType = "True,False", .DocDCFieldLength = "20,10", .CSVDocAssocFieldId = "3,4",
+            .DocDCFieldType = "S,D", .DocDCFieldValueType = "True,False", .DocDCFieldLength = "20,10", .CSVDocAssocFieldId = sDocColumns,
             .FolDataClassName = "Customer", .FolDataClassId = "2", .FolDCFieldId = "4", .FolDCFieldName = "CustomerName",
             .FolDCFieldType = "S", .FolDCFieldValueType = "False", .FolDCFieldLength = "50", .CSVFolAssocFieldId = "5"}
         GetType(frmCSVImport).GetField("linkinfoValues", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oForm, oLink)
@@ -73,6 +73,13 @@ Public Class ImportCsvTests
         ' The file exists and is named well; the folder column is missing.
         Dim oArgs() As Object = {Path.Combine(sDir, "a.pdf"), 0, False, 2, "val"}
         Assert.Equal(-1, CInt(GetType(frmCSVImport).GetMethod("ValidateImportDocCSV", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, oArgs)))
+    End Sub
+
+    <Fact>
+    Public Sub RowWithAnUnmappedOptionalDateIsValid()
+        SetMapping(sDocColumns:="3,")
+        Dim oArgs() As Object = {Path.Combine(sDir, "a.pdf") & ",Invoice A,F,A-001,,Acme", 0, False, 2, "val"}
+        Assert.Equal(1, CInt(GetType(frmCSVImport).GetMethod("ValidateImportDocCSV", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, oArgs)))
     End Sub
 
     <Fact>

@@ -6,10 +6,12 @@ Public Class MappingAndCabinetFileTests
     Inherits AppPathTestBase
 
     <Fact>
-    Public Sub QuotedCsvPiecesLoseTheirQuotesAndUnquotedOnesAreTrimmed()
+    Public Sub QuotedCsvPiecesLoseTheirQuotesKeepTheirCommasAndAllAreTrimmed()
         Dim sValues() As String = Nothing
         Assert.Equal(1, mdlFunctions.GetCSVValuesInArray("""John"",""Doe"",42", sValues, ""))
         Assert.Equal(New String() {"John", "Doe", "42"}, sValues)
+        Assert.Equal(1, mdlFunctions.GetCSVValuesInArray("a.tif, ""Main St, 5"" ,42", sValues, ""))
+        Assert.Equal(New String() {"a.tif", "Main St, 5", "42"}, sValues)
         Assert.Equal(1, mdlFunctions.GetCSVValuesInArray(" a , b ,c ", sValues, ""))
         Assert.Equal(New String() {"a", "b", "c"}, sValues)
     End Sub

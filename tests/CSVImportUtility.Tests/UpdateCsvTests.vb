@@ -43,6 +43,33 @@ Public Class UpdateCsvTests
         End Using
     End Function
 
+    ''' <summary>The update mapping dialog drops the rows of a search class when the class changes, and stays open when an overwrite is declined.</summary>
+    <Fact>
+    Public Sub MappingDialogDropsRowsOfAnotherClassAndStaysOpenWhenOverwriteIsDeclined()
+        Directory.CreateDirectory(Path.Combine(sDir, "UpdateDocument"))
+        File.WriteAllText(Path.Combine(sDir, "UpdateDocument", "M.xml"), "<UpdateDocument/>")
+        Dim oMain As frmCSVImport = Global.CSVImportUtility.My.MyProject.Forms.frmCSVImport
+        oMain.cboMappingList.Items.Clear()
+        oMain.cboMappingList.Items.Add(Global.CSVImportUtility.My.Resources.str033)
+        oMain.cboMappingList.SelectedIndex = 0
+        Using oDialog As New frmUpdateDocument
+            oDialog.Show()
+            mdlGlobal.msUpdateDocCSVFile = New String() {"Name", "No"}
+            GetType(frmUpdateDocument).GetMethod("FillValuesInComboBoxes", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oDialog, New Object() {mdlGlobal.msUpdateDocCSVFile})
+            oDialog.RbtnDCField.Checked = True
+            oDialog.BtnAdd.PerformClick()
+            Assert.Equal(1, oDialog.lvwSrchDataFldValue.Items.Count)
+            oDialog.cmbSrchDataClass.SelectedIndex = 1
+            Assert.Equal(0, oDialog.lvwSrchDataFldValue.Items.Count)
+            oDialog.BtnAdd.PerformClick()
+            oDialog.cmbAssDataClass.SelectedIndex = 0
+            oDialog.txtUpdateMap.Text = "M"
+            ClickAnswering(Windows.Forms.DialogResult.No, AddressOf oDialog.cmdOK.PerformClick)
+            Assert.StartsWith("A mapping by this name already exists.", sShown)
+            Assert.True(oDialog.Visible)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RowTooShortForTheMappingIsInvalid()
         Dim oInfo As New DataStructureModule.TagUpdateDocInfo With {.SearchCriteria = "Name", .Namefrom = 3, .AssociatedDataClassID = "-1"}
