@@ -185,11 +185,11 @@ Public Class frmBulkUserCreation
             ElseIf strLines Is Nothing Then
 
                 MessageBox.Show(str001, str002, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                ' The dialog is reopened so another file can be picked while this form stays
-                ' disabled. Cancelling it clears the name, so the unreadable file is not taken.
-                If OpnFilDlgBulkUserPath.ShowDialog() <> DialogResult.OK Then
-                    OpnFilDlgBulkUserPath.FileName = ""
-                End If
+                ' The OK is cancelled, so the unreadable file is not taken, and the dialog is
+                ' reopened so another file can be picked while this form stays disabled.
+                e.Cancel = True
+                OpnFilDlgBulkUserPath.FileName = ""
+                OpnFilDlgBulkUserPath.ShowDialog()
 
             End If
 

@@ -45,7 +45,10 @@ Public Class frmImportDocument
                 btnDocDCAdd.Enabled = True
             Else
                 MessageBox.Show(My.Resources.str001, My.Resources.str023, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                ' Reopens the picker so another header file can be chosen.
+                ' The OK is cancelled, so the unreadable file is not taken, and the picker is
+                ' reopened so another header file can be chosen.
+                e.Cancel = True
+                OpnFilDlgHDRCSVPath.FileName = ""
                 OpnFilDlgHDRCSVPath.ShowDialog()
             End If
             Me.Enabled = True

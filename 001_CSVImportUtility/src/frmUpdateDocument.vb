@@ -51,6 +51,9 @@ Public Class frmUpdateDocument
                 BtnAssAdd.Enabled = True
             Else
                 MessageBox.Show(My.Resources.str001, My.Resources.str023, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ' The OK is cancelled, so the unreadable file is not taken.
+                e.Cancel = True
+                OpnFilDlgHDRCSVPath.FileName = ""
                 OpnFilDlgHDRCSVPath.ShowDialog()
             End If
             Me.Enabled = True
