@@ -58,12 +58,7 @@ Public Class FrmUnregister
                         cabcount = cabcount + 1
                     Next
                 End If
-                ' The last slot is now a copy or the removed entry: drop it.
-                If UBound(cablist) > 0 Then
-                    ReDim Preserve cablist(UBound(cablist) - 1)
-                Else
-                    cablist = Nothing
-                End If
+                mdlFunctions.DropLastCabinet()
 
             End If
 

@@ -240,12 +240,7 @@ Partial Public Class frmCSVImport
                     indextoremove = indextoremove + 1
                 Next
             End If
-            ' The last slot is now a copy or the removed entry: drop it.
-            If UBound(cablist) > 0 Then
-                ReDim Preserve cablist(UBound(cablist) - 1)
-            Else
-                cablist = Nothing
-            End If
+            DropLastCabinet()
 
         Catch ex As Exception
             Me.Close()

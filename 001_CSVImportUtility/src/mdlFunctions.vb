@@ -132,6 +132,17 @@ Module mdlFunctions
         End Try
         GetRegisteredCabinetList = Nothing
     End Function
+    ''' <summary>
+    ''' Drops the last slot of cablist, which after an unregister's shift holds a copy or the
+    ''' removed entry. A list of one entry becomes Nothing.
+    ''' </summary>
+    Sub DropLastCabinet()
+        If UBound(cablist) > 0 Then
+            ReDim Preserve cablist(UBound(cablist) - 1)
+        Else
+            cablist = Nothing
+        End If
+    End Sub
     Function RemoveCabinet(ByVal sCabinetName As String) As Integer
         Dim AllNodes As XmlNodeList
         Dim sXPathQuery As String
