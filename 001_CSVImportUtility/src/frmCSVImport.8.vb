@@ -543,8 +543,8 @@ Partial Public Class frmCSVImport
             ' Gets the document Type of the image file.
             'Checks whether the Format is supported or not
             RTrimNull(sFileExt)
-            ' sFileExt is passed ByVal, so it still holds the extension afterwards; sDocumentType
-            ' is filled only when format detection fails.
+            ' sFileExt comes back as the detected format, or the extension when detection fails;
+            ' sDocumentType is filled only in that failure case.
             nFormatRet = GetFileFormat(sImageFile, sFileExt)
             If nFormatRet <> 1 Then
                 sDocumentType = sFileExt

@@ -155,6 +155,11 @@ Public Class frmRegister
         Catch ex As Exception
             Me.Enabled = True
             Me.Cursor = Cursors.Default
+            cboCablist.Items.Clear()
+            cboSites.Items.Clear()
+            cboCablist.Enabled = False
+            cboSites.Enabled = False
+            cmdOK.Enabled = False
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
             MessageBox.Show(ex.Message, My.Resources.Str028, MessageBoxButtons.OK, MessageBoxIcon.Information)
