@@ -4,7 +4,7 @@
 # CSV.ini, mappings, logs) is run/ at the top of the checkout.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
-[ -f "$here/001_CSVImportUtility/src/bin/Debug/net48/CSVImportUtility.exe" ] || bash "$here/build.sh"
+[ -f "$here/CSVImportUtility/bin/Debug/net48/CSVImportUtility.exe" ] || bash "$here/build.sh"
 export MONO_IOMAP=all LD_LIBRARY_PATH="$here/stubs/native/lib${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}" PATH="$here/stubs/bin:$PATH"
 server="$here/stubs/DocServer/bin/Debug/net48/DocServer.exe"
 if [ -f "$server" ] && ! (exec 3<>/dev/tcp/127.0.0.1/3333) 2>/dev/null; then
@@ -13,4 +13,4 @@ if [ -f "$server" ] && ! (exec 3<>/dev/tcp/127.0.0.1/3333) 2>/dev/null; then
 fi
 mkdir -p "$here/run" && cd "$here/run"
 xvfb=(); [ -n "${DISPLAY:-}" ] || xvfb=(xvfb-run -a -s "-screen 0 1280x1024x24")
-"${xvfb[@]}" mono "$here/001_CSVImportUtility/src/bin/Debug/net48/CSVImportUtility.exe"
+"${xvfb[@]}" mono "$here/CSVImportUtility/bin/Debug/net48/CSVImportUtility.exe"

@@ -1,5 +1,5 @@
 ' Stand-in for the document server (not the real product): a console program that answers the XML
-' requests 002_Mirario builds (XmlGenerator.vb) and parses, one per TCP connection on 127.0.0.1.
+' requests Mirario builds (XmlGenerator.vb) and parses, one per TCP connection on 127.0.0.1.
 ' Framing both ways: a 4-byte big-endian length, then that many bytes of UTF-8 XML without BOM.
 ' It dispatches on <Option>, answers with root <{Option}_Output> and <Status> first (0 = success,
 ' otherwise <Error> follows), and keeps its state in memory (Model.vb) while it runs.
