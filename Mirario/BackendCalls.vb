@@ -139,12 +139,12 @@ Public Class BackendCalls
    
     ''' <summary>
     ''' Takes server, port, cabinet and user DB id explicitly instead of the shared connection
-    ''' values. It returns the password life span. On an empty response Status is -1, and Exit Try
+    ''' values. It returns the image volume index. On an empty response Status is -1, and Exit Try
     ''' leaves the function without a Return, so it returns 0.
     ''' </summary>
     Public Function GetCabinetpropforThinClient(ByVal sServerAddress As String, ByVal sPort As String, ByVal CabinetName As String, ByVal UserDbid As String, ByRef Status As Integer, ByRef Errdescription As String) As Integer
         Try
-            Dim iPasswordLifeSpan As Integer
+            Dim iImageVolumeIndex As Integer
             Dim sXmlstr As String
             sXmlstr = XmlGenerator.clsxml.GenrateXMLForGetCabinetPropforThinClient(CabinetName, UserDbid)
             Dim sresult As String
@@ -154,21 +154,21 @@ Public Class BackendCalls
                 Status = -1
                 Exit Try
             End If
-            iPasswordLifeSpan = XmlGenerator.clsxml.ParseGetCabinetPropXMLForThinClient(sresult, Status, Errdescription)
-            Return iPasswordLifeSpan
+            iImageVolumeIndex = XmlGenerator.clsxml.ParseGetCabinetPropXMLForThinClient(sresult, Status, Errdescription)
+            Return iImageVolumeIndex
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
         End Try
     End Function
     ''' <summary>
-    ''' Returns the password life span. After Exit Try on an empty response the function returns 0
+    ''' Returns the image volume index. After Exit Try on an empty response the function returns 0
     ''' with Errdescription set, so check Errdescription and not the value alone.
     ''' </summary>
     Public Function GetCabinetprop(ByRef Errdescription As String) As Integer
         Try
             Dim iStatus As Integer
-            Dim iPasswordLifeSpan As Integer
+            Dim iImageVolumeIndex As Integer
             Dim sXmlstr As String
             sXmlstr = XmlGenerator.clsxml.GenrateXMLForGetCabinetProp
             Dim sResult As String
@@ -178,8 +178,8 @@ Public Class BackendCalls
                 iStatus = -1
                 Exit Try
             End If
-            iPasswordLifeSpan = XmlGenerator.clsxml.ParseGetCabinetPropXML(sResult, Errdescription)
-            Return iPasswordLifeSpan
+            iImageVolumeIndex = XmlGenerator.clsxml.ParseGetCabinetPropXML(sResult, Errdescription)
+            Return iImageVolumeIndex
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
@@ -287,9 +287,9 @@ Public Class BackendCalls
     End Function
     Public Function GetAncestorList(ByVal FolderID As Integer) As mdlDataStructure.TagFolder()
         Dim iStatus As Integer
-        Dim pnFetchCount, pnAncCount As Integer
+        Dim pnFetchCount, iListStatus As Integer
         Try
-            Dim udtGetAncestorListIn As mdlDataStructure.TagFolder()
+            Dim udtAncestorList As mdlDataStructure.TagFolder()
             Dim sXmlstr As String
             sXmlstr = XmlGenerator.clsxml.GenerateXMLGetAncestorListIn(FolderID)
             Dim sResult As String
@@ -299,8 +299,8 @@ Public Class BackendCalls
                 iStatus = -1
                 Return Nothing
             End If
-            udtGetAncestorListIn = XmlGenerator.clsxml.ParseXMLGetAncestorListOut(sResult, pnFetchCount, pnAncCount, sErrdescription)
-            Return udtGetAncestorListIn
+            udtAncestorList = XmlGenerator.clsxml.ParseXMLGetAncestorListOut(sResult, pnFetchCount, iListStatus, sErrdescription)
+            Return udtAncestorList
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
@@ -336,45 +336,45 @@ Public Class BackendCalls
     Friend Function ParseSearchFolderXML(ByVal xmlstr As String, ByRef sErrDescription As String, ByRef Status As Integer) As mdlDataStructure.TagFolder()
         Dim iIndexOfPrevSrch As Integer
         Dim iCnt As Integer
-        Dim iLoopIterator As Integer
-        Dim sIndentityString As String
+        Dim iTotalRecords As Integer
+        Dim sFolder As String
         Dim udtTempFolderproperty() As mdlDataStructure.TagFolder = Nothing
         ' Under On Error Resume Next, a failed CInt skips only that one assignment. The field
         ' keeps its default and parsing goes on with the next line.
         On Error Resume Next
         ' Starts at -1 so that a missing or non-numeric TotalNoOfRecords leaves the count
         ' negative, and the method returns Nothing.
-        iLoopIterator = -1
+        iTotalRecords = -1
         Status = CInt(GetStringValueOf("Status", "", xmlstr, False))
         sErrDescription = GetStringValueOf("Error", "", xmlstr, False)
-        iLoopIterator = CInt(GetStringValueOf("TotalNoOfRecords", "", xmlstr, False))
+        iTotalRecords = CInt(GetStringValueOf("TotalNoOfRecords", "", xmlstr, False))
         ' Status 0 with a count of exactly zero falls through to the Else branch. An empty result
         ' and an error status therefore both return Nothing.
-        If Status = 0 And iLoopIterator < 0 Then
-            iLoopIterator = 0
+        If Status = 0 And iTotalRecords < 0 Then
+            iTotalRecords = 0
             udtTempFolderproperty = Nothing
             Return udtTempFolderproperty
-        ElseIf Status = 0 And iLoopIterator > 0 Then
+        ElseIf Status = 0 And iTotalRecords > 0 Then
             iIndexOfPrevSrch = 0
             ' The loop runs TotalNoOfRecords times, not once per Folder element found. If the
             ' response holds fewer elements, the later entries are built from an empty string and
             ' keep empty or zero fields.
-            For iCnt = 0 To iLoopIterator - 1
+            For iCnt = 0 To iTotalRecords - 1
                 If iCnt = 0 Then
                     ReDim udtTempFolderproperty(0)
                     ' The first Folder is searched from position 1. Each later call resumes just
                     ' past the previous opening tag, so elements are taken in document order.
-                    sIndentityString = GetFirstValueOf("Folder", xmlstr, 1, iIndexOfPrevSrch)
+                    sFolder = GetFirstValueOf("Folder", xmlstr, 1, iIndexOfPrevSrch)
                 Else
                     ReDim Preserve udtTempFolderproperty(iCnt)
-                    sIndentityString = GetNextValueOf("Folder", xmlstr, iIndexOfPrevSrch)
+                    sFolder = GetNextValueOf("Folder", xmlstr, iIndexOfPrevSrch)
                 End If
-                udtTempFolderproperty(iCnt).FolderName = GetStringValueOf("FolderName", "", sIndentityString, False)
-                udtTempFolderproperty(iCnt).FolderId = CInt(GetStringValueOf("FolderIndex", "", sIndentityString, False))
-                udtTempFolderproperty(iCnt).ParentId = CInt(GetStringValueOf("ParentFolderIndex", "", sIndentityString, False))
-                udtTempFolderproperty(iCnt).ImageVolIndex = CInt(GetStringValueOf("ImageVolumeIndex", "", sIndentityString, False))
-                udtTempFolderproperty(iCnt).UserRights = GetStringValueOf("LoginUserRights", "", sIndentityString, False)
-                udtTempFolderproperty(iCnt).CreationDateTime = GetStringValueOf("CreationDateTime", "", sIndentityString, False)
+                udtTempFolderproperty(iCnt).FolderName = GetStringValueOf("FolderName", "", sFolder, False)
+                udtTempFolderproperty(iCnt).FolderId = CInt(GetStringValueOf("FolderIndex", "", sFolder, False))
+                udtTempFolderproperty(iCnt).ParentId = CInt(GetStringValueOf("ParentFolderIndex", "", sFolder, False))
+                udtTempFolderproperty(iCnt).ImageVolIndex = CInt(GetStringValueOf("ImageVolumeIndex", "", sFolder, False))
+                udtTempFolderproperty(iCnt).UserRights = GetStringValueOf("LoginUserRights", "", sFolder, False)
+                udtTempFolderproperty(iCnt).CreationDateTime = GetStringValueOf("CreationDateTime", "", sFolder, False)
 
             Next iCnt
         Else
@@ -677,9 +677,7 @@ Public Class BackendCalls
             sErrdescription = ""
             If (sResult = "") Then
                 sErrdescription = My.Resources.str1001
-                ' iStatus is -1 here, so the comparison is True, and CInt(True) is -1 in Visual
-                ' Basic. The method returns -1.
-                Return CInt(iStatus = -1)
+                Return iStatus
             End If
             iStatus = XmlGenerator.clsxml.ParseDisconnectFromCabinetXML(sResult, sErrdescription)
             gbCloseSocket = False
@@ -720,7 +718,6 @@ Public Class BackendCalls
     Public Function AddDocument(ByRef sErrdescription As String, ByVal FileName As String, ByRef DocProp As mdlDataStructure.TagDocument, ByVal ImageVolumeIndex As Integer) As Integer
         Dim iStatus As Integer
         Dim iDocumentID As Integer
-        Dim iLoginUserID As Integer = Me.LoginUserID
         Dim ISIndex As String = ""
         Try
             iStatus = AddDocumentToSMS(FileName, glbSiteId, ImageVolumeIndex, ISIndex, sErrdescription)
@@ -740,7 +737,6 @@ Public Class BackendCalls
             iStatus = XmlGenerator.clsxml.ParseAddDocumentXML(sResult, sErrdescription, iDocumentID)
             ' DocProp is ByRef, so the caller's structure receives the new document id.
             DocProp.DocumentId = iDocumentID
-            Me.LoginUserID = iLoginUserID
             Return iStatus
         Catch ex As Exception
             iStatus = -1
@@ -759,8 +755,6 @@ Public Class BackendCalls
         Dim iStatus As Integer
         Dim sDocID As String
         Dim xmlstr As String
-        Dim iReturnValue As Integer
-        Dim udtDocDBDataTemp As mdlDataStructure.TagDocDBData = New mdlDataStructure.TagDocDBData
         Try
             ' Splitting at the last "#" turns "1234#5" into document id "1234" and volume "5",
             ' which reverses the format built by the AddDocumentToSMS methods. An ISIndex with no
@@ -776,8 +770,7 @@ Public Class BackendCalls
                 ErrDescription = My.Resources.str1001
                 Return -1
             End If
-            iReturnValue = XmlGenerator.clsxml.ParseDeleteDocument(sResult, ErrDescription)
-            iStatus = iReturnValue
+            iStatus = XmlGenerator.clsxml.ParseDeleteDocument(sResult, ErrDescription)
         Catch ex As Exception
             Log.WriteLog(ex.Message)
             Log.WriteLog(ex.StackTrace)
@@ -793,12 +786,12 @@ Public Class BackendCalls
     ''' </summary>
     Public Function AddDocumentToSMSforThinClient(ByVal sServerAddress As String, ByVal sPort As String, ByVal cabinetName As String, ByVal FileName As String, ByVal SiteIndex As Short, ByVal ImageVolIndex As Integer, ByRef ISIndex As String, ByRef sErrDescription As String) As Integer
         Dim lpJtsidx As IntPtr
-        Dim hHold As IntPtr
-        Dim iReturnValue As Integer
+        Dim hResult As IntPtr
+        Dim iSocket As Integer
         Dim udtJtsidx As mdlDataStructure.TagJTSISIndex
         Dim udtDocDBDataTemp As mdlDataStructure.TagDocDBData = New mdlDataStructure.TagDocDBData
 
-        iReturnValue = 0
+        iSocket = 0
 
         Try
             ' Unmanaged buffer sized to TagJTSISIndex. The native call writes the new storage
@@ -806,15 +799,15 @@ Public Class BackendCalls
             lpJtsidx = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(mdlDataStructure.TagJTSISIndex)))
             ' sPort must hold an integer. Otherwise CInt raises before the native call, and the
             ' Catch logs it and returns -1.
-            hHold = NGISAddDocument_MT(iReturnValue, sServerAddress, CInt(sPort), cabinetName, ImageVolIndex, FileName, udtDocDBDataTemp, "", lpJtsidx)
+            hResult = NGISAddDocument_MT(iSocket, sServerAddress, CInt(sPort), cabinetName, ImageVolIndex, FileName, udtDocDBDataTemp, "", lpJtsidx)
 
             ' Both 1 and -6025 from the native call count as success, and the index buffer is read
             ' only then. Any other value goes back to the caller unchanged as the status.
-            If CType(hHold, Int32) <> 1 And CType(hHold, Int32) <> -6025 Then
+            If CType(hResult, Int32) <> 1 And CType(hResult, Int32) <> -6025 Then
                 ' ISIndex is a String, so this stores "-1".
                 ISIndex = -1
                 sErrDescription = My.Resources.str1002
-                Return CType(hHold, Int32)
+                Return CType(hResult, Int32)
             End If
 
             ' The native call fills the buffer with a 16-bit volume id at byte 0 and a 32-bit
@@ -825,7 +818,7 @@ Public Class BackendCalls
 
             ' ISIndex has the form "DocumentId#VolumeId". Document id 1234 on volume 5 gives
             ' "1234#5". DeleteDocumentFromSMS splits this same string at its last "#".
-            ISIndex = udtJtsidx.DocumentId & "#" & CType(udtJtsidx.VolumeId, Integer)
+            ISIndex = udtJtsidx.DocumentId & "#" & udtJtsidx.VolumeId
             Return (0)
         Catch ex As Exception
             Log.WriteLog(ex.Message)
@@ -844,20 +837,20 @@ Public Class BackendCalls
     ''' </summary>
     Public Function AddDocumentToSMS(ByVal FileName As String, ByVal SiteIndex As Short, ByVal ImageVolIndex As Integer, ByRef ISIndex As String, ByRef sErrDescription As String) As Integer
         Dim lpJtsidx As IntPtr
-        Dim hHold As IntPtr
-        Dim iReturnValue As Integer
+        Dim hResult As IntPtr
+        Dim iSocket As Integer
         Dim udtJtsidx As mdlDataStructure.TagJTSISIndex
         Dim udtDocDBDataTemp As mdlDataStructure.TagDocDBData = New mdlDataStructure.TagDocDBData
 
-        iReturnValue = 0
+        iSocket = 0
 
         Try
             lpJtsidx = Marshal.AllocHGlobal(Marshal.SizeOf(GetType(mdlDataStructure.TagJTSISIndex)))
-            hHold = NGISAddDocument_MT(iReturnValue, ServerAddress, Port, mdlGlobal.glbCabinetName, ImageVolIndex, FileName, udtDocDBDataTemp, "", lpJtsidx)
+            hResult = NGISAddDocument_MT(iSocket, ServerAddress, Port, mdlGlobal.glbCabinetName, ImageVolIndex, FileName, udtDocDBDataTemp, "", lpJtsidx)
 
             ' Same two success codes as the thin-client variant, but every other native result is
             ' reported as -1 here, not passed through.
-            If CType(hHold, Int32) <> 1 And CType(hHold, Int32) <> -6025 Then
+            If CType(hResult, Int32) <> 1 And CType(hResult, Int32) <> -6025 Then
                 ISIndex = -1
                 sErrDescription = My.Resources.str1002
                 Return (-1)
@@ -867,7 +860,7 @@ Public Class BackendCalls
             ' document id as Int32 at offset 2.
             udtJtsidx.VolumeId = Marshal.ReadInt16(lpJtsidx, 0)
             udtJtsidx.DocumentId = Marshal.ReadInt32(lpJtsidx, 2)
-            ISIndex = udtJtsidx.DocumentId & "#" & CType(udtJtsidx.VolumeId, Integer)
+            ISIndex = udtJtsidx.DocumentId & "#" & udtJtsidx.VolumeId
             Return (0)
         Catch ex As Exception
             Log.WriteLog(ex.Message)
@@ -882,7 +875,7 @@ Public Class BackendCalls
         Try
             Dim udtDataDefList() As mdlDataStructure.TagDataDef
             Dim sXmlstr As String
-            Dim iTotalDataDefs As Integer
+            Dim iStatus As Integer
             Dim sResult As String
             sXmlstr = XmlGenerator.clsxml.GenerateXMLGetDataDefListIn(StartPos, FetchCount)
             sResult = XmlGenerator.clsxml.ProcessRequest(sXmlstr, ServerAddress, Port)
@@ -890,7 +883,7 @@ Public Class BackendCalls
                 sErrdescription = My.Resources.str1001
                 Return Nothing
             End If
-            udtDataDefList = XmlGenerator.clsxml.ParseXMLGetDataDefListOut(sResult, iTotalDataDefs, sErrdescription)
+            udtDataDefList = XmlGenerator.clsxml.ParseXMLGetDataDefListOut(sResult, iStatus, sErrdescription)
 
             Return udtDataDefList
         Catch ex As Exception

@@ -86,16 +86,13 @@ Public Class XmlGenerator
         Dim xmlwriter As System.Xml.XmlWriter = Nothing
 
         xmlwriter = System.Xml.XmlWriter.Create(streamwr)
-        Dim sYear As String
-        sYear = CStr(Year(Now))
         Dim ExpiryDateTime As Date
-        ExpiryDateTime = Now
         Dim passwordExpiryDate As Date
-        Dim passwordExpiresIn As String
+        Dim sDefaultAccountExpiry As String
         Dim passwordExpiryTime As String
         Dim temp() As String
         ExpiryDateTime = Date.Now.Add(TimeSpan.FromDays(3650))
-        passwordExpiresIn = ExpiryDateTime.Year & "-" & ExpiryDateTime.Month & "-" & ExpiryDateTime.Day
+        sDefaultAccountExpiry = ExpiryDateTime.Year & "-" & ExpiryDateTime.Month & "-" & ExpiryDateTime.Day
 
         Try
             xmlwriter.WriteStartDocument()
@@ -119,7 +116,7 @@ Public Class XmlGenerator
             xmlwriter.WriteElementString("FamilyName", udtUser.FamilyName)
             xmlwriter.WriteElementString("Account", 0)
             If udtUser.AccountExpiresIn = "" Then
-                udtUser.AccountExpiresIn = passwordExpiresIn
+                udtUser.AccountExpiresIn = sDefaultAccountExpiry
             Else
                 If udtUser.AccountExpiresIn.Contains("-") = True Then
                     temp = udtUser.AccountExpiresIn.Split("-")
@@ -527,7 +524,7 @@ Public Class XmlGenerator
     'Code to generate Associate DD With Folder/Document XML
     Public Function GenrateXMLForAssociateDDWithFoldDoc(ByVal objectID As Integer, ByVal Objecttype As String, _
                                                          ByVal DataDefIndex As Integer, ByVal udtIndex() As mdlDataStructure.TagIndex, Optional ByVal ObjectName As String = "") As String
-        Dim strXML As String, i As Integer, j As Integer
+        Dim strXML As String, j As Integer
         Dim maxField As Integer
         Try
             strXML = "<?xml version=""1.0""?>" & vbCrLf
@@ -661,7 +658,6 @@ Public Class XmlGenerator
         Try
 
 
-            Dim i As Integer = 0
             Dim j As Integer = 0
             Do While reader.Read()
                 If (reader.NodeType = Xml.XmlNodeType.Element) Then
@@ -768,61 +764,51 @@ Public Class XmlGenerator
             Return strxml
         End Try
     End Function
-    Public Function ProcessRequest(ByVal Xmlin As String, ByVal m_sRemoteAddress As String, ByVal m_sRemotePort As String) As String
+    Public Function ProcessRequest(ByVal Xmlin As String, ByVal sRemoteAddress As String, ByVal sRemotePort As String) As String
 
         Dim strUserLocale As String
-        Dim bDone, bTempDone As Boolean
-        Dim lTotRcvd, lBuffLen, lTmp, n As Integer
-        Dim xmlo As System.Text.StringBuilder
-        Dim b(128) As Byte
-        Dim strReceive As String
+        Dim lBuffLen, lTmp, n As Integer
+        Dim bRequest(128) As Byte
         Dim strXMLOut As String
-        Dim strXMLTmp As String
-        Dim xmli As System.Text.StringBuilder
         Dim bBufferCntl(128) As Byte
-        Dim byteData(), CmdLenBuffer(), bTemp, m_bBuffer(), ByteTemp() As Byte
+        Dim byteData(), CmdLenBuffer(), bBuffer() As Byte
         Dim tmp As Byte
         Dim TotLen As Integer
-        Dim m_lMaxBuffLen As Integer
+        Dim lMaxBuffLen As Integer
         Dim sResponse As String
-        CmdLenBuffer = New Byte(4) {}
-        xmlo = New System.Text.StringBuilder(strReceive)
-        ByteTemp = New Byte(4) {}
-        xmli = New System.Text.StringBuilder(strXMLTmp)
         strUserLocale = "UTF-8"
-        m_lMaxBuffLen = 255
+        lMaxBuffLen = 255
         Dim ipAddr() As String
-        Dim nI32 As Integer
         Dim bConnIsLocal As Boolean
         Dim ep As Net.IPEndPoint
         Try
-            ReDim m_bBuffer(m_lMaxBuffLen)
+            ReDim bBuffer(lMaxBuffLen)
             If strUserLocale = "UTF-8" Then
-                b = System.Text.Encoding.UTF8.GetBytes(Xmlin)
+                bRequest = System.Text.Encoding.UTF8.GetBytes(Xmlin)
             Else
-                b = System.Text.Encoding.Default.GetBytes(Xmlin)
+                bRequest = System.Text.Encoding.Default.GetBytes(Xmlin)
             End If
 
             bConnIsLocal = False
 
-            ipAddr = m_sRemoteAddress.Split(".")
-            m_sRemoteAddress = ""
+            ipAddr = sRemoteAddress.Split(".")
+            sRemoteAddress = ""
             For n = 0 To UBound(ipAddr)
                 If (n <> UBound(ipAddr)) Then
-                    m_sRemoteAddress = m_sRemoteAddress & Trim(ipAddr(n)) & "."
+                    sRemoteAddress = sRemoteAddress & Trim(ipAddr(n)) & "."
                 Else
-                    m_sRemoteAddress = m_sRemoteAddress & Trim(ipAddr(n))
+                    sRemoteAddress = sRemoteAddress & Trim(ipAddr(n))
                 End If
             Next
 
-            ServerAddress = m_sRemoteAddress
+            ServerAddress = sRemoteAddress
             Dim ip As Net.IPAddress
             ip = Net.IPAddress.Parse(ServerAddress)   'For IPv4 only
             If Net.IPAddress.IsLoopback(ip) Then
-                ep = New Net.IPEndPoint(Net.IPAddress.Loopback, CInt(m_sRemotePort))
+                ep = New Net.IPEndPoint(Net.IPAddress.Loopback, CInt(sRemotePort))
                 bConnIsLocal = True
             Else
-                ep = New Net.IPEndPoint(ip, CInt(m_sRemotePort))
+                ep = New Net.IPEndPoint(ip, CInt(sRemotePort))
             End If
 
             If sc Is Nothing Then
@@ -830,8 +816,7 @@ Public Class XmlGenerator
                 sc.Connect(ep)
             End If
 
-            lBuffLen = Xmlin.Length
-            CmdLenBuffer = BitConverter.GetBytes(b.Length)
+            CmdLenBuffer = BitConverter.GetBytes(bRequest.Length)
 
             tmp = CmdLenBuffer(0)
             CmdLenBuffer(0) = CmdLenBuffer(3)
@@ -846,11 +831,10 @@ Public Class XmlGenerator
                 sc.Connect(ep)
 
             End If
-            sc.SendTo(b, 0, b.Length, SocketFlags.None, ep)
+            sc.SendTo(bRequest, 0, bRequest.Length, SocketFlags.None, ep)
 
             strXMLOut = ""
 
-            lTotRcvd = 0
             lTmp = 4
             Dim nOffset As Integer = 0
             Dim nRcvd As Integer
@@ -874,24 +858,22 @@ Public Class XmlGenerator
             TotLen = BitConverter.ToInt32(bBufferCntl, 0)
 
             If bConnIsLocal Then System.Threading.Thread.Sleep(500)
-            bTempDone = sc.Poll(0, SelectMode.SelectRead)
+            sc.Poll(0, SelectMode.SelectRead)
 
             If TotLen < 0 Then
                 Throw New System.IO.InvalidDataException("Invalid response length received: " & TotLen)
             End If
 
             Dim respStream As New System.IO.MemoryStream()
-            nOffset = 0
             Threading.Thread.Sleep(50)
             While (TotLen > 0)
-                nRcvd = sc.Receive(m_bBuffer, 0, Math.Min(TotLen, m_bBuffer.Length), SocketFlags.None)
+                nRcvd = sc.Receive(bBuffer, 0, Math.Min(TotLen, bBuffer.Length), SocketFlags.None)
                 If nRcvd = 0 Then
                     Throw New SocketException(SocketError.ConnectionReset)
                 End If
-                respStream.Write(m_bBuffer, 0, nRcvd)
-                bTempDone = sc.Poll(0, SelectMode.SelectRead)
+                respStream.Write(bBuffer, 0, nRcvd)
+                sc.Poll(0, SelectMode.SelectRead)
                 TotLen = TotLen - nRcvd
-                nOffset = nOffset + nRcvd
             End While
             byteData = respStream.ToArray()
             respStream.Close()
@@ -902,9 +884,8 @@ Public Class XmlGenerator
             Else
                 strXMLOut = System.Text.Encoding.Default.GetString(byteData, 0, lBuffLen)
             End If
-            xmlo.Append(strXMLOut)
 
-            sResponse = xmlo.ToString
+            sResponse = strXMLOut
             sc.Close()
             sc = Nothing
 
@@ -993,7 +974,6 @@ Public Class XmlGenerator
     ''''''''''''''''''''''''''''''Parse Xml to Get UserDbid and Handle the various Cases''''''''''''''''''''''''''''''''''
     Friend Function ParseConnectCabXML(ByVal xmlout As String, ByRef Status As Integer, ByRef sErrDescription As String, ByRef loginUserIndex As Integer) As String
         Dim UserDbid As String
-        Dim udtCabinet As mdlDataStructure.TagCabinet
         Try
             Status = CInt(GetStringValueOf("Status", "", xmlout, False))
             If (Status = -50127) Then
@@ -1066,7 +1046,7 @@ Public Class XmlGenerator
                         , ByVal iEnd As Integer) As String
 
         Dim sTagValue, sOpenTag, sCloseTag As String
-        Dim nStartPos, nEndPos, iRetEndPos As Integer
+        Dim nStartPos, nEndPos, iTagStart As Integer
 
         Try
 
@@ -1079,26 +1059,26 @@ Public Class XmlGenerator
                 Return ""
             End If
 
-            iRetEndPos = InStr(nStartPos, sParseString, sOpenTag, vbTextCompare)
+            iTagStart = InStr(nStartPos, sParseString, sOpenTag, vbTextCompare)
 
 
-            If iRetEndPos < 0 Then
+            If iTagStart < 0 Then
                 Return ""
             End If
 
             If nEndPos > 0 Then
-                If iRetEndPos > nEndPos Then
+                If iTagStart > nEndPos Then
                     Return ""
                 End If
             End If
 
 
-            nEndPos = InStr(iRetEndPos, sParseString, sCloseTag, vbTextCompare)
-            If nEndPos <= iRetEndPos Then
+            nEndPos = InStr(iTagStart, sParseString, sCloseTag, vbTextCompare)
+            If nEndPos <= iTagStart Then
                 Return ""
             End If
 
-            sTagValue = Mid(sParseString, iRetEndPos + Len(sOpenTag), nEndPos - (iRetEndPos + Len(sOpenTag)))
+            sTagValue = Mid(sParseString, iTagStart + Len(sOpenTag), nEndPos - (iTagStart + Len(sOpenTag)))
             Return Trim(sTagValue)
 
         Catch
@@ -1599,7 +1579,7 @@ Public Class XmlGenerator
     End Function
     ''''''''''''''''''''''''''''''''''''''' Parse XML for Cabinet Prop '''''''''''''''''''''''''''''''
     Friend Function ParseGetCabinetPropXML(ByVal xmlstr As String, ByRef ErrDescription As String) As Integer
-        Dim i As Integer = 0
+        Dim iImageVolumeIndex As Integer = 0
 
         Dim Status As Integer
         Dim stringread As New System.IO.StringReader(xmlstr)
@@ -1617,14 +1597,14 @@ Public Class XmlGenerator
                             ErrDescription = reader.ReadString()
                             Exit Do
                         Case "ImageVolumeIndex"
-                            i = reader.ReadString
+                            iImageVolumeIndex = reader.ReadString
 
                     End Select
                 End If
             Loop
 
             reader.Close()
-            Return i
+            Return iImageVolumeIndex
 
         Catch ex As Xml.XmlException
             reader.Close()
@@ -1640,7 +1620,7 @@ Public Class XmlGenerator
 
     End Function
     Friend Function ParseGetCabinetPropXMLForThinClient(ByVal xmlstr As String, ByRef status As Integer, ByRef ErrDescription As String) As Integer
-        Dim i As Integer = 0
+        Dim iImageVolumeIndex As Integer = 0
 
         Dim stringread As New System.IO.StringReader(xmlstr)
         Dim reader As New Xml.XmlTextReader(stringread)
@@ -1657,14 +1637,14 @@ Public Class XmlGenerator
                             ErrDescription = reader.ReadString()
                             Exit Do
                         Case "ImageVolumeIndex"
-                            i = reader.ReadString
+                            iImageVolumeIndex = reader.ReadString
 
                     End Select
                 End If
             Loop
 
             reader.Close()
-            Return i
+            Return iImageVolumeIndex
 
         Catch ex As Xml.XmlException
             reader.Close()
@@ -1828,7 +1808,6 @@ Public Class XmlGenerator
         reader.XmlResolver = Nothing
         Dim istatus As Integer
         Try
-            Dim i As Integer = 0
             Dim j As Integer = 0
             Do While reader.Read()
                 If (reader.NodeType = Xml.XmlNodeType.Element) Then
@@ -1844,7 +1823,6 @@ Public Class XmlGenerator
                     End Select
                 End If
             Loop
-            i = j
             reader.Close()
             Return udtUserList
         Catch ex As Xml.XmlException
@@ -1914,7 +1892,6 @@ Public Class XmlGenerator
         xmlwriter = System.Xml.XmlWriter.Create(streamwr)
         Dim sDay As String
         sDay = "6"
-        Dim strString As String
         Dim expDate As String
         expDate = CStr(Year(Now()) + 10) & "-" & _
         CStr(Month(Now())) & "-" & sDay & _
@@ -1970,7 +1947,7 @@ Public Class XmlGenerator
         Dim streamwr As New System.IO.StreamWriter(memstr)
         Dim xmlwriter As System.Xml.XmlWriter = Nothing
         xmlwriter = System.Xml.XmlWriter.Create(streamwr)
-        Dim sFolderName, sRootFolderPath, strImageVolume, strImageIndex, strDocType As String
+        Dim sFolderName, sRootFolderPath, strImageIndex, strDocType As String
         If FolderPath.Contains("\") Then
             FolderPath = FolderPath.Replace("\", "/")
         End If
@@ -2003,7 +1980,6 @@ Public Class XmlGenerator
                         xmlwriter.WriteElementString("IndexId", FolderIndexData(i).lIndexId.ToString)
                         xmlwriter.WriteElementString("IndexType", FolderIndexData(i).sClassType)
 
-                        Dim sValue As String = ""
                         xmlwriter.WriteElementString("IndexValue", FolderIndexData(i).sIndexValue)
 
                         xmlwriter.WriteEndElement()
@@ -2022,7 +1998,6 @@ Public Class XmlGenerator
                         xmlwriter.WriteStartElement("DocField")
                         xmlwriter.WriteElementString("DocIndexId", DocumentIndexData(i).lIndexId.ToString)
                         xmlwriter.WriteElementString("DocIndexType", DocumentIndexData(i).sClassType)
-                        Dim sValue As String = ""
                         xmlwriter.WriteElementString("DocIndexValue", DocumentIndexData(i).sIndexValue)
                         xmlwriter.WriteEndElement()
                     Next
@@ -2083,7 +2058,7 @@ Public Class XmlGenerator
         Dim streamwr As New System.IO.StreamWriter(memstr)
         Dim xmlwriter As System.Xml.XmlWriter = Nothing
         xmlwriter = System.Xml.XmlWriter.Create(streamwr)
-        Dim sFolderName, sRootFolderPath, strImageVolume, strImageIndex, strDocType As String
+        Dim sFolderName, sRootFolderPath, strImageIndex, strDocType As String
         If FolderPath.Contains("\") Then
             FolderPath = FolderPath.Replace("\", "/")
         End If
@@ -2116,7 +2091,6 @@ Public Class XmlGenerator
                         xmlwriter.WriteElementString("IndexId", FolderIndexData(i).lIndexId.ToString)
                         xmlwriter.WriteElementString("IndexType", FolderIndexData(i).sClassType)
 
-                        Dim sValue As String = ""
                         xmlwriter.WriteElementString("IndexValue", FolderIndexData(i).sIndexValue)
 
                         xmlwriter.WriteEndElement()
@@ -2135,7 +2109,6 @@ Public Class XmlGenerator
                         xmlwriter.WriteStartElement("DocField")
                         xmlwriter.WriteElementString("DocIndexId", DocumentIndexData(i).lIndexId.ToString)
                         xmlwriter.WriteElementString("DocIndexType", DocumentIndexData(i).sClassType)
-                        Dim sValue As String = ""
                         xmlwriter.WriteElementString("DocIndexValue", DocumentIndexData(i).sIndexValue)
                         xmlwriter.WriteEndElement()
                     Next
@@ -2277,7 +2250,6 @@ Public Class XmlGenerator
         Status = -1
         Try
             Dim iCounter, iTotCount As Integer
-            Dim lStatus As Integer
             iCounter = 0
             iTotCount = 0
             Do While reader.Read()
@@ -2469,27 +2441,27 @@ Public Class XmlGenerator
     Public Function GetFirstValueOf(ByVal sTag As String, ByVal sParseString As String, ByVal iStart As Integer, ByRef iIndexOfPrevSrch As Integer) As String
 
         Dim sTagValue, sOpenTag, sCloseTag As String
-        Dim nStartPos, nEndPos, iRetEndPos As Integer
+        Dim nStartPos, nEndPos, iTagStart As Integer
 
         Try
 
             sOpenTag = "<" & sTag & ">"
             sCloseTag = "</" & sTag & ">"
             nStartPos = iStart
-            iRetEndPos = InStr(nStartPos, sParseString, sOpenTag, CompareMethod.Text)
+            iTagStart = InStr(nStartPos, sParseString, sOpenTag, CompareMethod.Text)
 
-            If iRetEndPos < 0 Then
+            If iTagStart < 0 Then
                 Return ""
             End If
 
-            nEndPos = InStr(iRetEndPos, sParseString, sCloseTag, CompareMethod.Text)
-            If nEndPos <= iRetEndPos Then
+            nEndPos = InStr(iTagStart, sParseString, sCloseTag, CompareMethod.Text)
+            If nEndPos <= iTagStart Then
                 Return ""
             End If
 
             'for setting the Index of the last search
-            iIndexOfPrevSrch = iRetEndPos + Len(sOpenTag)
-            sTagValue = Mid(sParseString, iRetEndPos + Len(sOpenTag), nEndPos - (iRetEndPos + Len(sOpenTag)))
+            iIndexOfPrevSrch = iTagStart + Len(sOpenTag)
+            sTagValue = Mid(sParseString, iTagStart + Len(sOpenTag), nEndPos - (iTagStart + Len(sOpenTag)))
             Return Trim(sTagValue)
 
         Catch
@@ -2502,7 +2474,7 @@ Public Class XmlGenerator
     Public Function GetNextValueOf(ByVal sTag As String, ByVal sParseString As String, ByRef iIndexOfPrevSrch As Integer) As String
 
         Dim sTagValue, sOpenTag, sCloseTag As String
-        Dim nStartPos, nEndPos, iRetEndPos As Integer
+        Dim nStartPos, nEndPos, iTagStart As Integer
 
         Try
 
@@ -2510,20 +2482,20 @@ Public Class XmlGenerator
             sCloseTag = "</" & sTag & ">"
             nStartPos = iIndexOfPrevSrch
 
-            iRetEndPos = InStr(nStartPos, sParseString, sOpenTag, CompareMethod.Text)
+            iTagStart = InStr(nStartPos, sParseString, sOpenTag, CompareMethod.Text)
 
-            If iRetEndPos < 0 Then
+            If iTagStart < 0 Then
                 Return ""
             End If
 
-            nEndPos = InStr(iRetEndPos, sParseString, sCloseTag, CompareMethod.Text)
-            If nEndPos <= iRetEndPos Then
+            nEndPos = InStr(iTagStart, sParseString, sCloseTag, CompareMethod.Text)
+            If nEndPos <= iTagStart Then
                 Return ""
             End If
 
             'for setting the Index of the last search
-            iIndexOfPrevSrch = iRetEndPos + Len(sOpenTag)
-            sTagValue = Mid(sParseString, iRetEndPos + Len(sOpenTag), nEndPos - (iRetEndPos + Len(sOpenTag)))
+            iIndexOfPrevSrch = iTagStart + Len(sOpenTag)
+            sTagValue = Mid(sParseString, iTagStart + Len(sOpenTag), nEndPos - (iTagStart + Len(sOpenTag)))
             Return Trim(sTagValue)
 
         Catch
@@ -2916,8 +2888,6 @@ Public Class XmlGenerator
     Friend Function ParseAddFolderXML(ByVal xmlstr As String, ByRef sErrDescription As String, ByRef FolderId As Integer, ByRef ImageVolumeIndex As Integer) As Integer
         Dim reader As Xml.XmlTextReader
         Try
-            Dim sFolderId As String
-
             Dim istatus As Integer
             istatus = CInt(GetStringValueOf("Status", "", xmlstr, False))
 
@@ -2939,7 +2909,7 @@ Public Class XmlGenerator
     Friend Function ParseSearchFolderXML(ByVal xmlstr As String, ByRef sErrDescription As String, ByRef Status As Integer, ByRef TotalNoOfRecords As Integer) As mdlDataStructure.TagFolder()
         Dim udtFolder() As mdlDataStructure.TagFolder
         Try
-            Dim NoOfrecordsReturned, i, iArrayInd As Integer
+            Dim NoOfrecordsReturned, i As Integer
 
             Dim sFolder As String
 
@@ -2961,7 +2931,7 @@ Public Class XmlGenerator
                 Return udtFolder
             ElseIf (Status = 0 And NoOfrecordsReturned > 0) Then
 
-                Dim nStart, nEnd As Integer
+                Dim nStart As Integer
                 nStart = 0
                 For i = 0 To NoOfrecordsReturned - 1
                     If i = 0 Then
