@@ -1,10 +1,7 @@
-Imports Mirario.mdlFunctions
 Imports Mirario.mdlDataStructure
 Imports Mirario.mdlGlobal
-Imports Mirario.mdlProfile
 Imports System.IO
 Imports System.Security
-Imports Mirario.mdlSubFunctions
 
 Partial Public Class frmCSVImport
     Inherits System.Windows.Forms.Form
@@ -165,10 +162,9 @@ Partial Public Class frmCSVImport
         Dim lngRetVal As Integer
         Dim i As Integer
         Dim lFileHandle As Integer
-        Dim aryTif As Tif6Properties
+        Dim udtTifProps As Tif6Properties
         Dim udtBITMAPINFOHEADER As BITMAPINFOHEADER
         Dim xres_tiff As Single
-        Dim yres_tiff As Single
         Dim xres_bmp As Single
         Dim yres_bmp As Single
         Dim lResRatio As Single
@@ -196,8 +192,7 @@ Partial Public Class frmCSVImport
             xres_tiff = Single.Parse((compressImageSize.Substring(0, compressImageSize.LastIndexOf("*"))))
 
             ' To get the color of tiff file
-            retCode = NGIMFLT6_CheckTif6ForColor(sFileName, nTifColor)
-            nResType = retCode
+            nResType = NGIMFLT6_CheckTif6ForColor(sFileName, nTifColor)
             If nResType < 1 Then
                 MsgBox(" error in getting Tif Color" & nResType)
                 Call CSVLog.WriteLog("Errorcode in getting Tif Color=" & nResType)
@@ -227,9 +222,9 @@ Partial Public Class frmCSVImport
 
             'To check the properties of tiff
             'Open tif file
-            lFileHandle = CreateFile(sFileName, &H80000000, 0, 0, 3, 128, 0)
+            lFileHandle = CreateFile(sFileName, GENERIC_READ, 0, 0, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, 0)
             'Get properties of the tif file
-            nResType = NGIMFLT6_GetTif6Properties(lFileHandle, DISK_FILE, 1, aryTif)
+            nResType = NGIMFLT6_GetTif6Properties(lFileHandle, DISK_FILE, 1, udtTifProps)
             If nResType < 1 Then
                 MsgBox(" Error in getting properties of the Tif file" & nResType)
                 Call CSVLog.WriteLog("Errorcode in getting properties of the Tif file=" & nResType)
@@ -241,7 +236,7 @@ Partial Public Class frmCSVImport
 
             'if resolution is higher then decrease it 
 
-            If (aryTif.XResolutionInches > xres_tiff) Then
+            If (udtTifProps.XResolutionInches > xres_tiff) Then
 
                 'copy the Tiff file into Temp directory
                 sTempFile = appPath & "/Compress_" & IO.Path.GetFileName(sFileName)
@@ -249,7 +244,7 @@ Partial Public Class frmCSVImport
                 File.Copy(sFileName, sTempFile, True)
                 'Convert pages of single tif to DIB then resize it and compress
                 'Open tif file
-                lFileHandle = CreateFile(sFileName, &H80000000, 0, 0, 3, 128, 0)
+                lFileHandle = CreateFile(sFileName, GENERIC_READ, 0, 0, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, 0)
 
                 For i = 1 To docNoOFpages
                     'retrieve the page from the file
@@ -433,7 +428,7 @@ Partial Public Class frmCSVImport
                     udtTifCompInfo.cQuality = 1
                     udtTifCompInfo.JPEGFormat = 1 ' 1-jpeg
                     udtTifCompInfo.YCbCrSubSample = 2
-                    udtTifCompInfo.CompScheme = aryTif.CompressionScheme
+                    udtTifCompInfo.CompScheme = udtTifProps.CompressionScheme
                     udtTifCompInfo.lQuality = -1
                     'added following code to store the image by getting proper compression scheme 
 
@@ -475,7 +470,7 @@ Partial Public Class frmCSVImport
 
                 If (sCutOffValue) Then
                     sErrdescription = "Document size is less than user's requirement and user choose to delete such document."
-                    'v1 delete the file 
+                    'delete the file 
                     File.Delete(sFileName)
 
                     ' The return value is not set on this path, so the function returns 0 after
@@ -569,7 +564,6 @@ Partial Public Class frmCSVImport
                 Case "GIF", "BMP", "PCX", "DCX", "JPG", "JPEG"
                     'Kill the file in local temporary 
                     File.Delete(Trim(sLocTempPath) & Trim(sFileName) + ".TIF")
-                    sTipPath = Trim(sLocTempPath) & sFileName + ".TIF"
 
                     sTipPath = sLocTempPath & sFileName & ".TIF"
                     nFormatRet = ConvertAllFormatImages(sImageFile, UCase(sDocumentType), sTipPath)

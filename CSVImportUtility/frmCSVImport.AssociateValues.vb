@@ -7,16 +7,11 @@ Imports System.IO.Path
 
 Imports Mirario.BackendCalls
 Imports Mirario.mdlDataStructure
-Imports Mirario.mdlConstants
 Imports Mirario.mdlGlobal
-Imports Mirario.mdlDebug
 
 
 Partial Public Class frmCSVImport
     Inherits System.Windows.Forms.Form
-
-    'variable to store the folder path for which the volume id was fetched
-    'this variable is used to store glbVolumeId 
 
     ''' <summary>
     ''' Handles one CSV row in update mode: finds documents or folders under the root folder that
@@ -33,20 +28,14 @@ Partial Public Class frmCSVImport
         Dim SearchFieldFromCsvArray() As String
 
         Dim sAssocFieldFromCsvArray() As String
-        Dim ssearchDataFldNameCSV As String
-        Dim AssocDataFldNameCSV As String
-        Dim AssocDataFldIDCSV As String
         Dim AssocDDataClassID As String
         Dim AssocObjName As String
-        Dim TmpArray() As String ' temporary string array used during spliting
         Dim siterate As Integer
         Dim saDataDefFieldInfoCSV() As Mirario.mdlDataStructure.TagIndex
         Dim saAssocFields() As Mirario.mdlDataStructure.TagIndex
         Dim DataClassProp() As Mirario.mdlDataStructure.TagDataDefField
         Dim SrchString As String
         Dim SrchFolderName As String
-        Dim NoOfFolders As Integer
-        Dim FolderIterate As Integer
         Dim DocExists As Boolean
         Dim DocProperty As Mirario.mdlDataStructure.TagDocument
         Dim FolderProperty As Mirario.mdlDataStructure.TagFolder
@@ -54,16 +43,10 @@ Partial Public Class frmCSVImport
         Dim indexcount2 As Integer
         Dim arrFolderIds() As Integer
         Dim iCount2 As Integer
-        Dim sValue As String
         Dim sQuartArr1() As String
         Dim sQuartArr2() As String
         Dim sQuartArr3() As String
-        Dim sQuartArr4() As String
-        Dim sQuartArr5() As String
 
-        Dim SrchDataFldNameCSV As String
-        Dim SrchDataFldIDCSV As String
-        Dim SrchDataFldTypeCSV As String
 
 
         Dim SearchCriteria As String
@@ -72,7 +55,6 @@ Partial Public Class frmCSVImport
         Dim arrSrchDDIDCSV() As Mirario.mdlDataStructure.TAGDDSEARCHEX
         Dim ArrSrchDocs() As Mirario.mdlDataStructure.TagDocument = Nothing
         Dim ArrSrchFolders() As Mirario.mdlDataStructure.TagFolder = Nothing
-        Dim ArrUpdDDID() As Integer
         'Set the default value of the return value to -1  
         iRetVal = -1
 
@@ -480,13 +462,10 @@ Partial Public Class frmCSVImport
         Dim arrIndexVal() As Mirario.mdlDataStructure.TagIndex
         Dim sDocDataClassId As String
         Dim NewDoc As Mirario.mdlDataStructure.TagDocument
-        Dim errDesc As String
         Dim arrIndexFolVal() As Mirario.mdlDataStructure.TagIndex
         Dim sFolderPath As String
-        Dim arrQuartets2() As String
         Dim lErrcode As Integer
         Dim lIndexId As Integer
-        Dim sVolName As String
         Dim sDocFilepath As String
         Dim sChkFoldChk As String
         Dim sChkDupDoc As String

@@ -28,7 +28,7 @@ Partial Public Class frmCSVImport
             lDisplayPages As Integer, lNewDocId As Integer
         Dim arszDocument() As String
         Dim sSectionData() As String
-        Dim tmpstr As String, lValue As String
+        Dim sDocComment As String, lValue As String
 
         'document index
         Dim udtDocIndex(0) As TagIndex
@@ -84,7 +84,7 @@ Partial Public Class frmCSVImport
                 msDataClassName = FetchDataFromArrayString(sSectionData, "DataDefName", o)
                 m = Val(FetchDataFromArrayString(sSectionData, "NoOfFields", o))
                 n = Val(FetchDataFromArrayString(sSectionData, "NoOfGlobalIndexes", o))
-                tmpstr = FetchDataFromArrayString(sSectionData, "DocumentComment", o)
+                sDocComment = FetchDataFromArrayString(sSectionData, "DocumentComment", o)
                 sKeywords = FetchDataFromArrayString(sSectionData, "AliasKeyWords", o)
                 lDocId = 0
                 ' A doubled comma escapes a comma inside a path. It is swapped for Chr(181) before
@@ -194,12 +194,11 @@ Partial Public Class frmCSVImport
                 If sDocName <> "" Then udtDocument.DocName = sDocName
                 If sDocType <> "" Then udtDocument.Doctype = sDocType
                 If k > 0 Then udtDocument.NoOfPages = k
-                udtDocument.Comment = tmpstr
+                udtDocument.Comment = sDocComment
                 If Not (udtDocument.ISIndex Is Nothing) And udtDocument.ISIndex <> "-1" Then
 
                     ' The root path and parent folder are joined with no separator added.
                     lNewDocId = mdlGlobal.becalls.BulkUpload(udtDocument, sRootFolderPath & sParentFolder, udtDocIndex, udtDocFieldIndex, Mirario.mdlGlobal.sErrdescription, lDocId, sFolderDataDefName, Trim(msDataClassName), "", "N", lFolderId)
-                    p = lNewDocId
                 End If
                 lImportedDocs += 1
 
@@ -241,27 +240,27 @@ LogError:
         End Try
     End Function
 
-    Private Function checkFieldType(ByVal type1 As String, ByRef type2 As String)
+    Private Function checkFieldType(ByVal sTypeCode As String, ByRef sFieldType As String)
 
         On Error GoTo LogError
 
         ' Unknown or blank codes fall back to "S", the same as "10".
-        Select Case Trim(type1)
+        Select Case Trim(sTypeCode)
 
             Case "1"
-                type2 = "B"
+                sFieldType = "B"
             Case "3"
-                type2 = "I"
+                sFieldType = "I"
             Case "4"
-                type2 = "L"
+                sFieldType = "L"
             Case "6"
-                type2 = "F"
+                sFieldType = "F"
             Case "8"
-                type2 = "D"
+                sFieldType = "D"
             Case "10"
-                type2 = "S"
+                sFieldType = "S"
             Case Else
-                type2 = "S"
+                sFieldType = "S"
         End Select
 
         Exit Function

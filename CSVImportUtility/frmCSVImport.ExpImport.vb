@@ -6,7 +6,7 @@ Partial Public Class frmCSVImport
 
     Inherits System.Windows.Forms.Form
 
-    Private Sub BtnDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDone.Click
+    Private Sub cmdDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDone.Click
         Try
             Me.Cursor = Cursors.WaitCursor
             gbConvertImage = Me.ChkConvertImage.Checked
@@ -220,7 +220,7 @@ Partial Public Class frmCSVImport
         Dim sOutErrDesc As String = ""
         Dim bflag As Boolean
         Dim iiStat As Integer
-        Dim Names() As String
+        Dim sSubFolderSection() As String
         Dim iRetVal As Integer
         Dim iIndex As Integer
         Dim iCount As Integer
@@ -230,7 +230,7 @@ Partial Public Class frmCSVImport
         Dim lFolderIndex As Integer
         Dim sDataDef As String
         Dim lDataDefId, lFolderId As Integer
-        Dim ClsStr As String
+        Dim sFolderComment As String
         Dim sFieldType As String
         Dim Data_Field() As String = Nothing
         Dim AryIndexes() As TagIndex
@@ -242,9 +242,9 @@ Partial Public Class frmCSVImport
         On Error GoTo lImportErr
         iRetVal = ReadINISection("Export", sFileName, Data_Field)
         If iRetVal = 1 Then
-            ClsStr = Trim(FetchDataFromArrayString(Data_Field, "FolderComment", iStatus))
-            If Trim(ClsStr) = "" Then
-                ClsStr = Chr(181)
+            sFolderComment = Trim(FetchDataFromArrayString(Data_Field, "FolderComment", iStatus))
+            If Trim(sFolderComment) = "" Then
+                sFolderComment = Chr(181)
             End If
         End If
         If iNoFields > 0 Then
@@ -260,9 +260,9 @@ Partial Public Class frmCSVImport
                     bflag = True
                     oDDef(iCount).Length = CInt(FetchDataFromArrayString(Data_Field, "FieldLength", iStatus))
                     oDDef(iCount).iIndextype = FetchDataFromArrayString(Data_Field, "FieldType", iStatus)
-                    checkFieldType(CStr(oDDef(iCount).iIndextype), sFieldType)
+                    checkFieldType(oDDef(iCount).iIndextype, sFieldType)
                     oDDef(iCount).type = sFieldType
-                    AryIndexes(iCount).sClassType = CStr(oDDef(iCount).iIndextype)
+                    AryIndexes(iCount).sClassType = oDDef(iCount).iIndextype
                     oDDef(iCount).Name = FetchDataFromArrayString(Data_Field, "FieldName", iStatus)
                     AryIndexes(iCount).sIndexValue = FetchDataFromArrayString(Data_Field, "FieldValue", iStatus)
                     oDDef(iCount).Value = AryIndexes(iCount).sIndexValue
@@ -321,12 +321,12 @@ setindexid:
             For iCount = 0 To UBound(Data_Field)
                 If Trim(Data_Field(iCount)) <> "" Then
                     sSectionTag = Mid(Data_Field(iCount), InStr(1, Data_Field(iCount), "=", CompareMethod.Text) + 1)
-                    iRetVal = ReadINISection(sSectionTag & "Export", sFileName, Names)
+                    iRetVal = ReadINISection(sSectionTag & "Export", sFileName, sSubFolderSection)
                     If iRetVal = 1 Then
-                        sSubFolderName = FetchDataFromArrayString(Names, "FolderName", iStatus)
-                        lNoDocs2 = Val(FetchDataFromArrayString(Names, "NoOfDocuments", iStatus))
-                        lNoFld2 = Val(FetchDataFromArrayString(Names, "NoFields", iStatus))
-                        sDataDef = FetchDataFromArrayString(Names, "DataDefName", iStatus)
+                        sSubFolderName = FetchDataFromArrayString(sSubFolderSection, "FolderName", iStatus)
+                        lNoDocs2 = Val(FetchDataFromArrayString(sSubFolderSection, "NoOfDocuments", iStatus))
+                        lNoFld2 = Val(FetchDataFromArrayString(sSubFolderSection, "NoFields", iStatus))
+                        sDataDef = FetchDataFromArrayString(sSubFolderSection, "DataDefName", iStatus)
                         iiStat = NGImportFolderSingle(sFolderName & "/" & sSubFolderName, lNoFld2, lNoDocs2, sFileName, sDataDef, lNoFld2, lFolderId, sdir, sSectionTag, sTmp)
                         ' A failed subfolder asks the user. No stops with -1 and hands back this
                         ' folder's error text; Yes moves on to the next subfolder.
@@ -375,7 +375,7 @@ lImportErr:
         Dim lFolderIndex As Integer
         Dim sDataDef As String
         Dim lDataDefId, lFolderId As Integer
-        Dim ClsStr As String
+        Dim sFolderComment As String
         Dim sFieldType As String
         Dim Data_Field() As String = Nothing
         Dim AryIndexes() As TagIndex
@@ -387,9 +387,9 @@ lImportErr:
         On Error GoTo lImportErr
         iRetVal = ReadINISection(sFileSectionTag & "Export", sFileName, Data_Field)
         If iRetVal = 1 Then
-            ClsStr = FetchDataFromArrayString(Data_Field, "FolderComment", iStatus)
-            If Trim(ClsStr) = "" Then
-                ClsStr = Chr(181)
+            sFolderComment = FetchDataFromArrayString(Data_Field, "FolderComment", iStatus)
+            If Trim(sFolderComment) = "" Then
+                sFolderComment = Chr(181)
             End If
         End If
         If iNoFields > 0 Then
@@ -451,16 +451,16 @@ setindexid:
         End If
         iRetVal = ReadINISection(sFileSectionTag & "SubFolders", sFileName, Data_Field)
         If iRetVal = 1 Then
-            Dim namess() As String
+            Dim sSubFolderSection() As String
             For iCount = 0 To UBound(Data_Field)
                 If Trim(Data_Field(iCount)) <> "" Then
                     sSectionTag = Mid(Data_Field(iCount), InStr(1, Data_Field(iCount), "=", CompareMethod.Text) + 1)
-                    iRetVal = ReadINISection(sSectionTag & "Export", sFileName, namess)
+                    iRetVal = ReadINISection(sSectionTag & "Export", sFileName, sSubFolderSection)
                     If iRetVal = 1 Then
-                        sSubFolderName = FetchDataFromArrayString(namess, "FolderName", iStatus)
-                        lNoDocs2 = Val(FetchDataFromArrayString(namess, "NoOfDocuments", iStatus))
-                        lNoFld2 = Val(FetchDataFromArrayString(namess, "NoFields", iStatus))
-                        sDataDef = FetchDataFromArrayString(namess, "DataDefName", iStatus)
+                        sSubFolderName = FetchDataFromArrayString(sSubFolderSection, "FolderName", iStatus)
+                        lNoDocs2 = Val(FetchDataFromArrayString(sSubFolderSection, "NoOfDocuments", iStatus))
+                        lNoFld2 = Val(FetchDataFromArrayString(sSubFolderSection, "NoFields", iStatus))
+                        sDataDef = FetchDataFromArrayString(sSubFolderSection, "DataDefName", iStatus)
                         ' Nested folders go under this folder's lFolderId. If this folder had
                         ' neither documents nor fields, lFolderId is still 0.
                         iiStat = NGImportFolderSingle(sFolderName & "/" & sSubFolderName, lNoFld2, lNoDocs2, sFileName, sDataDef, lNoFld2, lFolderId, sdir, sSectionTag, sTmp)

@@ -114,8 +114,7 @@ Partial Public Class frmCSVImport
             'the code will load the total no of records from text file
             lngLineNumber = 0
             While (Not txtReader.EndOfStream)
-                Dim datatext As String = ""
-                datatext = txtReader.ReadLine
+                txtReader.ReadLine()
                 lngLineNumber = lngLineNumber + 1
             End While
 
@@ -168,11 +167,9 @@ Partial Public Class frmCSVImport
                 ' never exceeds Maximum, because both passes count the same lines.
                 CSVProgressBar.Value = lngLineNumber
 
-                Dim strTempString As String = ""
-                strTempString = strTextLine
                 ' Blank lines are not processed, logged or copied. With ChkdelLine checked they
                 ' are therefore dropped from the CSV.
-                If strTempString = "" Then
+                If strTextLine = "" Then
                     lngBlankLines = lngBlankLines + 1
                     Continue While
                 End If

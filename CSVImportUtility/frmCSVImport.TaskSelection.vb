@@ -2,8 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports System.IO
-Imports Mirario.CommonFunctionsUtility
-Imports Mirario.SharedMemory
 
 Partial Public Class frmCSVImport
     Inherits System.Windows.Forms.Form
@@ -189,7 +187,7 @@ Partial Public Class frmCSVImport
         Me.Close()
     End Sub
 
-    Private Sub CntMnuConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuConnect.Click
+    Private Sub mnuConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuConnect.Click
         frmCon.ShowDialog()
     End Sub
 #End Region

@@ -28,10 +28,10 @@ Partial Public Class frmCSVImport
             Dim DataCSV() As String
             Dim sCSVPath As String
 
-            Dim sCriteria() As String
-            Dim rec_DataClasses() As String
-            Dim str_Criteria() As String
-            Dim SrchDCCriteria() As String
+            Dim arrAssocFieldName() As String
+            Dim arrAssocFieldId() As String
+            Dim arrSrchFieldId() As String
+            Dim arrCSVColumn() As String
             Dim DCRecDCFieldType() As String
             Dim DCRecDCFieldLength() As String
             Dim DCRecDCFieldName() As String
@@ -61,12 +61,12 @@ Partial Public Class frmCSVImport
                     ' Each mapping setting is a comma-separated list. A value without a comma is
                     ' treated as a one-entry list. All lists in this section must line up entry by
                     ' entry.
-                    str_Criteria = SrchAndUpdateInfo.SrchDataFieldsID.Split(",")
+                    arrSrchFieldId = SrchAndUpdateInfo.SrchDataFieldsID.Split(",")
 
                 Else
                     ' ReDim Preserve on an unassigned array simply creates the single slot.
-                    ReDim Preserve str_Criteria(0)
-                    str_Criteria(0) = SrchAndUpdateInfo.SrchDataFieldsID
+                    ReDim Preserve arrSrchFieldId(0)
+                    arrSrchFieldId(0) = SrchAndUpdateInfo.SrchDataFieldsID
                 End If
                 If SrchAndUpdateInfo.SrchDataFieldsType.Contains(",") = True Then
                     DCRecDCFieldType = SrchAndUpdateInfo.SrchDataFieldsType.Split(",")
@@ -98,14 +98,14 @@ Partial Public Class frmCSVImport
                 End If
                 If SrchAndUpdateInfo.SrchCSV.Contains(",") = True Then
 
-                    SrchDCCriteria = SrchAndUpdateInfo.SrchCSV.Split(",")
+                    arrCSVColumn = SrchAndUpdateInfo.SrchCSV.Split(",")
 
                 Else
 
-                    ReDim Preserve SrchDCCriteria(0)
-                    SrchDCCriteria(0) = SrchAndUpdateInfo.SrchCSV
+                    ReDim Preserve arrCSVColumn(0)
+                    arrCSVColumn(0) = SrchAndUpdateInfo.SrchCSV
                 End If
-                DcFldMap = getCSVDataFldMappingforValidation(str_Criteria, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, DCRecDCFieldName, SrchDCCriteria, DataCSV, SrchAndUpdateInfo.DateFormat)
+                DcFldMap = getCSVDataFldMappingforValidation(arrSrchFieldId, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, DCRecDCFieldName, arrCSVColumn, DataCSV, SrchAndUpdateInfo.DateFormat)
                 For i As Integer = 0 To UBound(DcFldMap)
                     EditFlag = isValidDCFldValue(DcFldMap(i).sClassType, DcFldMap(i).iIndexLength, DcFldMap(i).sIndexValue, DcFldMap(i).sClassValueType)
 
@@ -119,7 +119,7 @@ Partial Public Class frmCSVImport
 
             End If
             ' This clears the column list so the associated-field section builds its own list.
-            Erase SrchDCCriteria
+            Erase arrCSVColumn
 
 
             sAssocDCId = SrchAndUpdateInfo.AssociatedDataClassID
@@ -127,18 +127,18 @@ Partial Public Class frmCSVImport
             ' is neither empty nor "-1".
             If SrchAndUpdateInfo.AssociatedDataClassID <> "" And SrchAndUpdateInfo.AssociatedDataClassID <> "-1" Then
                 If SrchAndUpdateInfo.AssocDataFieldsID.Contains(",") = True Then
-                    rec_DataClasses = SrchAndUpdateInfo.AssocDataFieldsID.Split(",")
+                    arrAssocFieldId = SrchAndUpdateInfo.AssocDataFieldsID.Split(",")
 
                 Else
-                    ReDim Preserve rec_DataClasses(0)
-                    rec_DataClasses(0) = SrchAndUpdateInfo.AssocDataFieldsID
+                    ReDim Preserve arrAssocFieldId(0)
+                    arrAssocFieldId(0) = SrchAndUpdateInfo.AssocDataFieldsID
                 End If
 
                 If SrchAndUpdateInfo.AssocDataFieldsName.Contains(",") = True Then
-                    sCriteria = SrchAndUpdateInfo.AssocDataFieldsName.Split(",")
+                    arrAssocFieldName = SrchAndUpdateInfo.AssocDataFieldsName.Split(",")
                 Else
-                    ReDim Preserve sCriteria(0)
-                    sCriteria(0) = SrchAndUpdateInfo.AssocDataFieldsName
+                    ReDim Preserve arrAssocFieldName(0)
+                    arrAssocFieldName(0) = SrchAndUpdateInfo.AssocDataFieldsName
                 End If
 
 
@@ -161,13 +161,13 @@ Partial Public Class frmCSVImport
                     DCRecDCFieldLength(0) = SrchAndUpdateInfo.AssocDataFieldsLength
                 End If
                 If SrchAndUpdateInfo.AssocCSV.Contains(",") = True Then
-                    SrchDCCriteria = SrchAndUpdateInfo.AssocCSV.Split(",")
+                    arrCSVColumn = SrchAndUpdateInfo.AssocCSV.Split(",")
                 Else
-                    ReDim Preserve SrchDCCriteria(0)
-                    SrchDCCriteria(0) = SrchAndUpdateInfo.AssocCSV
+                    ReDim Preserve arrCSVColumn(0)
+                    arrCSVColumn(0) = SrchAndUpdateInfo.AssocCSV
                 End If
 
-                AssocFldMap = getCSVDataFldMappingforValidation(rec_DataClasses, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, sCriteria, SrchDCCriteria, DataCSV, SrchAndUpdateInfo.DateFormat)
+                AssocFldMap = getCSVDataFldMappingforValidation(arrAssocFieldId, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, arrAssocFieldName, arrCSVColumn, DataCSV, SrchAndUpdateInfo.DateFormat)
 
                 For i As Integer = 0 To UBound(AssocFldMap)
                     EditFlag = isValidDCFldValue(AssocFldMap(i).sClassType, AssocFldMap(i).iIndexLength, AssocFldMap(i).sIndexValue, AssocFldMap(i).sClassValueType)
@@ -198,10 +198,10 @@ Partial Public Class frmCSVImport
         Dim iRetVal As Integer
         Try
 
-            Dim rec_DataClasses() As String
-            Dim str_Criteria() As String
-            Dim SrchDCCriteria() As String
-            Dim sCriteria() As String
+            Dim arrDocFieldId() As String
+            Dim arrFolFieldId() As String
+            Dim arrCSVColumn() As String
+            Dim arrDocFieldName() As String
 
             Dim FolDataClass As String
             Dim DocDataClass As String
@@ -210,7 +210,7 @@ Partial Public Class frmCSVImport
             Dim EditFlag As Boolean
             Dim sFolNameValue As String
             Dim ValidateLogName As String
-            Dim TxtCSVPath As String
+            Dim sDocFilePath As String
             Dim isValidPath As Boolean
             Dim TifFileName As String
             Dim Ext As String
@@ -229,25 +229,23 @@ Partial Public Class frmCSVImport
             ' Import validation errors go to a separate log from the update validation errors.
             ValidateLogName = DataCSVFileName + "_ValError.log"
 
-            ' This local TxtCSVPath hides the form's text box of the same name. Here it holds the
-            ' document file path taken from the row.
-            TxtCSVPath = Datacsv(linkinfoValues.FileNameFrom)
+            sDocFilePath = Datacsv(linkinfoValues.FileNameFrom)
 
-            If System.IO.File.Exists(TxtCSVPath) = True Then
+            If System.IO.File.Exists(sDocFilePath) = True Then
 
-                Ext = TxtCSVPath.Substring(TxtCSVPath.LastIndexOf(".") + 1)
+                Ext = sDocFilePath.Substring(sDocFilePath.LastIndexOf(".") + 1)
                 ' This takes the file name without its folder or extension: "C:\scan\doc1.tif"
                 ' gives "doc1".
-                TifFileName = IO.Path.GetFileNameWithoutExtension(TxtCSVPath)
+                TifFileName = IO.Path.GetFileNameWithoutExtension(sDocFilePath)
                 ' Only the extension "TIF", in any case, gets a page count. For any other file,
                 ' IsValidTiffFile and TiffPages keep the values the caller passed in.
                 If Ext.ToUpper = "TIF" Then
-                    retType = NGIMFLT6_GetPageCountTif6(TxtCSVPath, TiffPages)
+                    retType = NGIMFLT6_GetPageCountTif6(sDocFilePath, TiffPages)
                     ' Only a return of 1 counts as a readable TIFF.
                     If retType = 1 Then
                         IsValidTiffFile = True
                     Else
-                        CSVLog.WriteValidationLog("File at path : " & TxtCSVPath & " is  invalid TIF File", ValidateLogName)
+                        CSVLog.WriteValidationLog("File at path : " & sDocFilePath & " is  invalid TIF File", ValidateLogName)
                         IsValidTiffFile = False
                         iRetVal = -1
                     End If
@@ -256,7 +254,7 @@ Partial Public Class frmCSVImport
                 isValidPath = True
 
             Else
-                CSVLog.WriteValidationLog("File does not exists at given path : " & TxtCSVPath & " at line number :  " & LineNumber, ValidateLogName)
+                CSVLog.WriteValidationLog("File does not exists at given path : " & sDocFilePath & " at line number :  " & LineNumber, ValidateLogName)
                 iRetVal = -1
             End If
             ' When the document name has its own column, it replaces the name taken from the file
@@ -309,10 +307,10 @@ Partial Public Class frmCSVImport
             If (FolDataClass <> -1) And (linkinfoValues.FolDCFieldId <> "") Then
 
                 If linkinfoValues.FolDCFieldId.Contains(",") = True Then
-                    str_Criteria = linkinfoValues.FolDCFieldId.Split(",")
+                    arrFolFieldId = linkinfoValues.FolDCFieldId.Split(",")
                 Else
-                    ReDim Preserve str_Criteria(0)
-                    str_Criteria(0) = linkinfoValues.FolDCFieldId
+                    ReDim Preserve arrFolFieldId(0)
+                    arrFolFieldId(0) = linkinfoValues.FolDCFieldId
                 End If
 
                 If linkinfoValues.FolDCFieldType.Contains(",") = True Then
@@ -344,12 +342,12 @@ Partial Public Class frmCSVImport
                 End If
 
                 If linkinfoValues.CSVFolAssocFieldId.Contains(",") = True Then
-                    SrchDCCriteria = linkinfoValues.CSVFolAssocFieldId.Split(",")
+                    arrCSVColumn = linkinfoValues.CSVFolAssocFieldId.Split(",")
                 Else
-                    ReDim Preserve SrchDCCriteria(0)
-                    SrchDCCriteria(0) = linkinfoValues.CSVFolAssocFieldId
+                    ReDim Preserve arrCSVColumn(0)
+                    arrCSVColumn(0) = linkinfoValues.CSVFolAssocFieldId
                 End If
-                FolAssocFld = getCSVDataFldMappingforValidation(str_Criteria, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, DCRecDCFieldName, SrchDCCriteria, Datacsv, linkinfoValues.DateFormat)
+                FolAssocFld = getCSVDataFldMappingforValidation(arrFolFieldId, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, DCRecDCFieldName, arrCSVColumn, Datacsv, linkinfoValues.DateFormat)
 
                 For i As Integer = 0 To UBound(FolAssocFld)
                     EditFlag = isValidDCFldValue(FolAssocFld(i).sClassType, FolAssocFld(i).iIndexLength, FolAssocFld(i).sIndexValue, FolAssocFld(i).sClassValueType)
@@ -360,22 +358,22 @@ Partial Public Class frmCSVImport
                 Next
             End If
             ' This clears the column list before the document fields build theirs.
-            Erase SrchDCCriteria
+            Erase arrCSVColumn
 
             ' Document fields are checked only when at least one is mapped.
             If linkinfoValues.DocDCFieldId <> "" Then
 
                 If linkinfoValues.DocDCFieldId.Contains(",") = True Then
-                    rec_DataClasses = linkinfoValues.DocDCFieldId.Split(",")
+                    arrDocFieldId = linkinfoValues.DocDCFieldId.Split(",")
                 Else
-                    ReDim Preserve rec_DataClasses(0)
-                    rec_DataClasses(0) = linkinfoValues.DocDCFieldId
+                    ReDim Preserve arrDocFieldId(0)
+                    arrDocFieldId(0) = linkinfoValues.DocDCFieldId
                 End If
                 If linkinfoValues.DocDCFieldName.Contains(",") = True Then
-                    sCriteria = linkinfoValues.DocDCFieldName.Split(",")
+                    arrDocFieldName = linkinfoValues.DocDCFieldName.Split(",")
                 Else
-                    ReDim Preserve sCriteria(0)
-                    sCriteria(0) = linkinfoValues.DocDCFieldName
+                    ReDim Preserve arrDocFieldName(0)
+                    arrDocFieldName(0) = linkinfoValues.DocDCFieldName
                 End If
                 If linkinfoValues.DocDCFieldType.Contains(",") = True Then
                     DCRecDCFieldType = linkinfoValues.DocDCFieldType.Split(",")
@@ -397,12 +395,12 @@ Partial Public Class frmCSVImport
                 End If
 
                 If linkinfoValues.CSVDocAssocFieldId.Contains(",") = True Then
-                    SrchDCCriteria = linkinfoValues.CSVDocAssocFieldId.Split(",")
+                    arrCSVColumn = linkinfoValues.CSVDocAssocFieldId.Split(",")
                 Else
-                    ReDim Preserve SrchDCCriteria(0)
-                    SrchDCCriteria(0) = linkinfoValues.CSVDocAssocFieldId
+                    ReDim Preserve arrCSVColumn(0)
+                    arrCSVColumn(0) = linkinfoValues.CSVDocAssocFieldId
                 End If
-                DocAssocFld = getCSVDataFldMappingforValidation(rec_DataClasses, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, sCriteria, SrchDCCriteria, Datacsv, linkinfoValues.DateFormat)
+                DocAssocFld = getCSVDataFldMappingforValidation(arrDocFieldId, DCRecDCFieldType, RecDCFieldValueType, DCRecDCFieldLength, arrDocFieldName, arrCSVColumn, Datacsv, linkinfoValues.DateFormat)
 
 
                 For i As Integer = 0 To UBound(DocAssocFld)

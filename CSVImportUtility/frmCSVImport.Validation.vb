@@ -171,16 +171,14 @@ Partial Public Class frmCSVImport
         Dim DataCSVFileName As String
         Dim msgval As DialogResult
         Dim iInValidLine As Integer
-        Dim iinvalidf As Integer
-        ' intTifOfValidImport holds the sum of TIF pages and intTifOfInvalidImport holds the count
-        ' of rows with a valid TIF, whatever the names say.
-        Dim intTifOfValidImport As Integer = 0
-        Dim intTifOfInvalidImport As Integer = 0
-        iinvalidf = 0
+        Dim iInvalidTifCount As Integer
+        Dim iTifPageCount As Integer = 0
+        Dim iValidTifCount As Integer = 0
+        iInvalidTifCount = 0
         Dim UploadCSVPath As String
         Dim extn As String
         Dim CSVRecord As String
-        Dim appSelection As Integer
+        Dim iLineResult As Integer
         Dim vallogpath As String
         Dim messageshow As String
         Dim recNum As Integer = 0
@@ -189,7 +187,7 @@ Partial Public Class frmCSVImport
 
         Try
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-            appSelection = 1
+            iLineResult = 1
 
             '''''''''''''check for validation empties
             UploadCSVPath = Trim(TxtCSVPath.Text)
@@ -302,28 +300,26 @@ Partial Public Class frmCSVImport
                     If RBtnImport.Checked = True Then
                         IntRet = 0
                         blnValidTif = False
-                        appSelection = ValidateImportDocCSV(CSVRecord, IntRet, blnValidTif, recNum, DataCSVFileName)
-                        ' IntRet is summed as the TIF page count. blnValidTif True is tallied in
-                        ' intTifOfInvalidImport, which the summary reports as the number of valid
-                        ' TIF files.
-                        intTifOfValidImport += IntRet
+                        iLineResult = ValidateImportDocCSV(CSVRecord, IntRet, blnValidTif, recNum, DataCSVFileName)
+                        ' IntRet is summed as the TIF page count.
+                        iTifPageCount += IntRet
                         If blnValidTif = True Then
-                            intTifOfInvalidImport = intTifOfInvalidImport + 1
+                            iValidTifCount = iValidTifCount + 1
                         Else
-                            iinvalidf = iinvalidf + 1
+                            iInvalidTifCount = iInvalidTifCount + 1
                         End If
 
                     ElseIf RBtnUpdate.Checked = True Then
-                        appSelection = ValidateUpdateDocCSV(CSVRecord, recNum, DataCSVFileName)
+                        iLineResult = ValidateUpdateDocCSV(CSVRecord, recNum, DataCSVFileName)
 
                     ElseIf RBtnBulkUser.Checked = True Then
-                        appSelection = ValidateBulkUserCreation(CSVRecord, recNum, DataCSVFileName, ErrorMessage)
+                        iLineResult = ValidateBulkUserCreation(CSVRecord, recNum, DataCSVFileName, ErrorMessage)
                     End If
 
                     ' Only -1 marks a line invalid; any other return is logged as valid. With no
-                    ' task button checked, appSelection keeps its starting value of 1, so every
+                    ' task button checked, iLineResult keeps its starting value of 1, so every
                     ' line passes.
-                    If appSelection = -1 Then
+                    If iLineResult = -1 Then
                         blnError = True
                         iInValidLine = iInValidLine + 1
                         ' ErrorMessage is filled only by the bulk-user check, and only when that
@@ -340,10 +336,10 @@ Partial Public Class frmCSVImport
             Me.Enabled = True
 
             If RBtnImport.Checked = True Then
-                CSVLog.WriteValidationLog("Total Number of TIF files are : " & (intTifOfInvalidImport + iinvalidf), logFileName)
-                CSVLog.WriteValidationLog("Number of valid TIF files are : " & intTifOfInvalidImport, logFileName)
-                CSVLog.WriteValidationLog("Number of invalid TIF files are : " & iinvalidf, logFileName)
-                CSVLog.WriteValidationLog("Number of TIF Pages for scanned files are : " & intTifOfValidImport, logFileName)
+                CSVLog.WriteValidationLog("Total Number of TIF files are : " & (iValidTifCount + iInvalidTifCount), logFileName)
+                CSVLog.WriteValidationLog("Number of valid TIF files are : " & iValidTifCount, logFileName)
+                CSVLog.WriteValidationLog("Number of invalid TIF files are : " & iInvalidTifCount, logFileName)
+                CSVLog.WriteValidationLog("Number of TIF Pages for scanned files are : " & iTifPageCount, logFileName)
             End If
 
             CSVLog.WriteValidationLog("Total Number of Lines in CSV file : " & iValidLine + iInValidLine, logFileName)
@@ -389,7 +385,6 @@ Partial Public Class frmCSVImport
         Dim CSVValue() As String
         Dim ErrFilePath As String
         Dim strAccExpDate As String
-        Dim CabinetPath As String
         Dim strEmailID As String
         Dim strFaxNo As String
         Dim strPwdExpIn As String
@@ -401,7 +396,6 @@ Partial Public Class frmCSVImport
         Try
 
             ErrFilePath = DataCSVFileName + "_Error.log"
-            CabinetPath = TxtCSVPath.Text.Trim
             Call GetCSVValuesInArray(strInput, CSVValue, "")
             strUserName = CSVValue(BulkUserInfo.UserNameFrom)
 

@@ -76,6 +76,8 @@ Partial Public Class frmCSVImport
 
     Private logFileName As String
 
+    'variable to store the folder path for which the volume id was fetched
+    'this variable is used to store glbVolumeId 
     Private glbFolPathforVolID As String
     Private glbVolumeId As Integer
 #End Region

@@ -341,7 +341,7 @@ Public Class frmFolderView
             Dim lngFlag As Integer
             Dim IFolderModified As TagFolder()
             Dim TotalSearchResults As Integer
-            Dim i As Integer, j As Integer
+            Dim i As Integer
             lngParentFoldId(0) = lblLookInFolder.Tag
             ' Must run before the label's Tag is overwritten, because the parent id is looked up
             ' from the current folder.

@@ -211,7 +211,6 @@ Module mdlFunctions
             If cablist Is Nothing Then
                 Exit Function
             End If
-            Dim sConnStr As String
             Dim i As Integer
             Dim sCabinetName As String = glbCabinetName
             For i = 0 To UBound(cablist)
@@ -296,11 +295,6 @@ Module mdlFunctions
         End Try
     End Function
     Function GetCSVValuesInArray(ByVal sCSVString As String, ByRef sCSVValues() As String, ByVal sCharIfNoValue As String) As Integer
-        Dim sStrNoOfFields() As String
-        Dim i As Integer
-        Dim iStart As Integer
-        Dim iEnd As Integer
-        Dim bItsCommaAsValue As Boolean
         ' Returns 1 on success and -1 on failure.
         GetCSVValuesInArray = -1
         Try

@@ -3,7 +3,6 @@ Option Explicit On
 Imports System.IO
 Imports Mirario.BackendCalls
 Imports Mirario.mdlDataStructure
-Imports Mirario.POMConverter
 Imports System.Runtime.InteropServices
 Imports System.Xml
 Module mdlGlobal
