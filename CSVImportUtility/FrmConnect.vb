@@ -6,7 +6,7 @@ Public Class frmConnect
     ''' </summary>
     Private Sub CmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOk.Click
 
-        Dim CabName As String
+        Dim sConnectError As String
         Dim lRet As Integer
         Dim Msg As Integer
         Dim uname As String
@@ -18,31 +18,30 @@ Public Class frmConnect
             uname = txtUserName.Text
             pwd = TxtPassword.Text
             UserDBID = GetUsrDBID(glbCabinetName)
-            lRet = becalls.ConnectToCabinet(CabName, glbCabinetName, uname, pwd, UserDBID, False, True)
+            lRet = becalls.ConnectToCabinet(sConnectError, glbCabinetName, uname, pwd, UserDBID, False, True)
             If lRet <> 0 Then
                 ' This code prompts before a second attempt; only the retry passes True as the
                 ' sixth argument, which is the session take-over path.
                 If lRet = -50167 Then
                     Msg = MessageBox.Show(My.Resources.str003, My.Resources.str004, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    ' MessageBox.Show returns a DialogResult: 6 is Yes, 7 is No.
-                    If Msg = 6 Then
-                        lRet = becalls.ConnectToCabinet(CabName, glbCabinetName, uname, pwd, UserDBID, True, True)
-                    ElseIf Msg = 7 Then
+                    If Msg = Windows.Forms.DialogResult.Yes Then
+                        lRet = becalls.ConnectToCabinet(sConnectError, glbCabinetName, uname, pwd, UserDBID, True, True)
+                    ElseIf Msg = Windows.Forms.DialogResult.No Then
                         ' Answering No closes the dialog without connecting, and the main window
                         ' is left unchanged.
                         Me.Close()
                         Exit Sub
                     End If
-                    ' A failed retry reports the server's error text (CabName) and leaves the dialog
+                    ' A failed retry reports the server's error text (sConnectError) and leaves the dialog
                     ' open; for -1 the stored user DB id is also discarded.
                     If lRet <> 0 And lRet <> -1 Then
-                        MessageBox.Show(CabName, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(sConnectError, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     ElseIf lRet = -1 Then
                         UserDBID = ""
-                        MessageBox.Show(CabName, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBox.Show(sConnectError, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 ElseIf lRet = -50127 Or lRet = 101 Or lRet = -50003 Or lRet = -1 Or lRet = -50208 Or lRet = -50006 Or lRet = -50010 Or lRet = -50125 Or lRet = -50110 Or lRet = -50141 Then
-                    MessageBox.Show(CabName, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(sConnectError, My.Resources.str004, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Me.Cursor = Cursors.Default
                     Exit Sub
                 ElseIf lRet = -1003 Then
@@ -181,7 +180,7 @@ Public Class frmConnect
         End Try
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkLabelRegCabinet.LinkClicked
+    Private Sub lnkLabelRegCabinet_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkLabelRegCabinet.LinkClicked
         Dim frmReg As frmRegister
         Dim icnt As Integer
         Try

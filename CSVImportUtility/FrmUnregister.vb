@@ -21,41 +21,41 @@ Public Class FrmUnregister
         Dim j As Integer
         Dim rc As Integer
         Try
-            Dim cabcount As Integer
+            Dim iCabIndex As Integer
 
-            cabcount = -1
+            iCabIndex = -1
 
             For j = 0 To UBound(cablist)
                 ' The cabinet removed is the list selection; a name match that is still connected
                 ' counts as not found.
                 If cablist(j).Name = CStr(lbxUnregcab.SelectedItem) And cablist(j).Isconnected = False Then
-                    cabcount = j
+                    iCabIndex = j
                     Exit For
                 End If
             Next
             ' -1 covers both a connected cabinet and a name missing from cablist, so both get the
             ' disconnect message.
-            If cabcount = -1 Then
+            If iCabIndex = -1 Then
                 MessageBox.Show("Please disconnect the cabinet before unregistering. ", "Unregister Cabinet", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             Else
                 rc = mdlFunctions.RemoveCabinet(CStr(lbxUnregcab.SelectedItem))
-                If cabcount = UBound(cablist) Then
+                If iCabIndex = UBound(cablist) Then
                 Else
                     ' j still holds the match index after Exit For; later entries shift down one
                     ' slot, e.g. a match at 1 of 4 copies entries 2 and 3 into 1 and 2.
                     For i = j + 1 To UBound(cablist)
                         ' Fields are copied one by one, so a field added to the cabinet structure
                         ' must be copied here too.
-                        cablist(cabcount).Name = cablist(i).Name
-                        cablist(cabcount).Isconnected = cablist(i).Isconnected
-                        cablist(cabcount).PortId = cablist(i).PortId
-                        cablist(cabcount).ServerAddress = cablist(i).ServerAddress
-                        cablist(cabcount).userDbid = cablist(i).userDbid
-                        cablist(cabcount).DBPath = cablist(i).DBPath
-                        cablist(cabcount).Type = cablist(i).Type
-                        cablist(cabcount).SiteId = cablist(i).SiteId
-                        cabcount = cabcount + 1
+                        cablist(iCabIndex).Name = cablist(i).Name
+                        cablist(iCabIndex).Isconnected = cablist(i).Isconnected
+                        cablist(iCabIndex).PortId = cablist(i).PortId
+                        cablist(iCabIndex).ServerAddress = cablist(i).ServerAddress
+                        cablist(iCabIndex).userDbid = cablist(i).userDbid
+                        cablist(iCabIndex).DBPath = cablist(i).DBPath
+                        cablist(iCabIndex).Type = cablist(i).Type
+                        cablist(iCabIndex).SiteId = cablist(i).SiteId
+                        iCabIndex = iCabIndex + 1
                     Next
                 End If
                 mdlFunctions.DropLastCabinet()

@@ -83,7 +83,6 @@ Public Class frmBulkUserCreation
     Private Sub lblAdvanced_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnklblAdvanced.LinkClicked
 
         Dim location As Point
-        Dim err As String
 
         Try
 
@@ -126,7 +125,6 @@ Public Class frmBulkUserCreation
 
         Catch ex As Exception
 
-            err = ex.Message
             WriteLog(ex.Message)
             WriteLog(ex.StackTrace)
 
@@ -173,7 +171,7 @@ Public Class frmBulkUserCreation
 
             Dim strLines() As String
             Dim strFile As String
-            strFile = Trim(OpnFilDlgBulkUserPath.FileName.ToString())
+            strFile = Trim(OpnFilDlgBulkUserPath.FileName)
             strLines = ReadValuesFromFile(strFile)
 
             If strLines IsNot Nothing Then
@@ -294,13 +292,13 @@ Public Class frmBulkUserCreation
 
             Me.Cursor = Cursors.WaitCursor
 
-            Dim isLinkCorrect As Short
+            Dim iSaveResult As Short
 
-            isLinkCorrect = SaveBulkUserLinkInformationInXML()
+            iSaveResult = SaveBulkUserLinkInformationInXML()
 
             ' Only a brand-new mapping is added to the list. str033 is removed and re-added so it
             ' stays the last item.
-            If isLinkCorrect = 1 Then
+            If iSaveResult = 1 Then
                 frmCSVImport.cboMappingList.Items.Remove(str033)
                 frmCSVImport.cboMappingList.Items.Add(txtUserMappingName.Text)
                 frmCSVImport.cboMappingList.SelectedItem = txtUserMappingName.Text
@@ -311,7 +309,7 @@ Public Class frmBulkUserCreation
             Me.Cursor = Cursors.Default
 
             ' A declined overwrite (0) or a failed save (-1) keeps the form open with its settings.
-            If isLinkCorrect = 0 Or isLinkCorrect = -1 Then
+            If iSaveResult = 0 Or iSaveResult = -1 Then
                 Exit Sub
             End If
             Me.Close()

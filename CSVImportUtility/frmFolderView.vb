@@ -337,16 +337,16 @@ Public Class frmFolderView
         Try
             Dim lngParentFoldId(0) As Integer
             Dim strsearchstring As String
-            Dim Ifolderlist As TagFolder
+            Dim udtCurrentFolder As TagFolder
             Dim lngFlag As Integer
-            Dim IFolderModified As TagFolder()
+            Dim IResults As TagFolder()
             Dim TotalSearchResults As Integer
             Dim i As Integer
             lngParentFoldId(0) = lblLookInFolder.Tag
             ' Must run before the label's Tag is overwritten, because the parent id is looked up
             ' from the current folder.
-            Ifolderlist = becalls.GetFolderProp(sErrdescription, lngParentFoldId(0), lngFlag, "N")
-            lngParentFoldId(0) = Ifolderlist.ParentId
+            udtCurrentFolder = becalls.GetFolderProp(sErrdescription, lngParentFoldId(0), lngFlag, "N")
+            lngParentFoldId(0) = udtCurrentFolder.ParentId
             lnkRootFolder.Tag = lngParentFoldId(0)
             ' Drops the last path part. If the text holds no "\", LastIndexOf returns -1,
             ' Substring throws, and the catch logs it with the folder unchanged. The link is
@@ -364,21 +364,21 @@ Public Class frmFolderView
                 txtSearchFoldName.Text = "*"
             End If
             strsearchstring = txtSearchFoldName.Text
-            IFolderModified = becalls.SearchFolder(lngParentFoldId, "N", strSearchString, "", "", "", "", "", "", "N", Nothing, 1, glbBatchSize, TotalSearchResults, 2)
+            IResults = becalls.SearchFolder(lngParentFoldId, "N", strSearchString, "", "", "", "", "", "", "N", Nothing, 1, glbBatchSize, TotalSearchResults, 2)
             lvwFolders.Items.Clear()
-            If Not IFolderModified Is Nothing Then
+            If Not IResults Is Nothing Then
 
 
-                For i = 0 To UBound(IFolderModified)
-                    lvwFolders.Items.Add(IFolderModified(i).FolderName, 2)
+                For i = 0 To UBound(IResults)
+                    lvwFolders.Items.Add(IResults(i).FolderName, 2)
                     lvwFolders.Items(i).ImageIndex = 2
                     lvwFolders.Items(i).StateImageIndex = 2
-                    lvwFolders.Items(i).Tag = IFolderModified(i).FolderId
+                    lvwFolders.Items(i).Tag = IResults(i).FolderId
 
                 Next
                 lvwFolders.Items(0).Selected = True
                 lvwFolders.Items(0).Focused = True
-                If TotalSearchResults > IFolderModified.Length Then
+                If TotalSearchResults > IResults.Length Then
 
                     lnklblNext.Enabled = True
                     lnklblPrevious.Enabled = False
@@ -416,14 +416,14 @@ Public Class frmFolderView
             nfolder.ShowDialog()
 
             Me.Cursor = Cursors.Default
-            Dim lvItemFound As New ListViewItem, itmIndex As Integer
-            Dim ierrCode As Integer, iParentid As Integer
+            Dim itmIndex As Integer
+            Dim iImageVolumeIndex As Integer, iParentid As Integer
             iParentid = glbParentFolderId
             Dim NewFolderId As Integer
             Dim lngResult As Integer
             ' An empty name means there is nothing to create, and no folder is added.
             If glbnewfolName <> "" Then
-                lngResult = becalls.AddFolder(glbnewfolName, sErrdescription, NewFolderId, iErrCode, iParentid, "Y")
+                lngResult = becalls.AddFolder(glbnewfolName, sErrdescription, NewFolderId, iImageVolumeIndex, iParentid, "Y")
             Else
                 Exit Sub
             End If
@@ -451,7 +451,7 @@ Public Class frmFolderView
     End Sub
 
    
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdclose.Click
+    Private Sub cmdclose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdclose.Click
         Me.Close()
     End Sub
 End Class

@@ -35,7 +35,7 @@ Public Class frmImportDocument
             ' and the error path.
             Me.Enabled = False
             Dim CSVDocFilePath As String
-            CSVDocFilePath = Trim(OpnFilDlgHDRCSVPath.FileName.ToString())
+            CSVDocFilePath = Trim(OpnFilDlgHDRCSVPath.FileName)
 
             msDocImportCSVFile = ReadValuesFromFile(CSVDocFilePath)
 
@@ -184,16 +184,16 @@ Public Class frmImportDocument
                                 DCFieldIds = linkinfoValues.DocDCFieldId.Split(",")
                                 sFDataValueType = linkinfoValues.DocDCFieldValueType.Split(",")
 
-                                Dim dastr As ListViewItem
+                                Dim lvItem As ListViewItem
                                 For i = 0 To UBound(CSVAssocFieldIds)
                                     If CSVAssocFieldIds(i) <> "" Then
-                                        dastr = lvwDocDataFldval.Items.Add(DCFieldNames(i))
-                                        dastr.SubItems(0).Tag = DCFieldIds(i)
-                                        dastr.SubItems.Add(linkinfoValues.CSVFieldName(CSVAssocFieldIds(i)))
-                                        dastr.SubItems(1).Tag = CSVAssocFieldIds(i)
-                                        dastr.SubItems.Add(cmbDocDataClass.SelectedItem)
-                                        dastr.SubItems(2).Tag = cmbDocDataClass.SelectedItem.ToString
-                                        dastr.Checked = Boolean.Parse(sFDataValueType(i))
+                                        lvItem = lvwDocDataFldval.Items.Add(DCFieldNames(i))
+                                        lvItem.SubItems(0).Tag = DCFieldIds(i)
+                                        lvItem.SubItems.Add(linkinfoValues.CSVFieldName(CSVAssocFieldIds(i)))
+                                        lvItem.SubItems(1).Tag = CSVAssocFieldIds(i)
+                                        lvItem.SubItems.Add(cmbDocDataClass.SelectedItem)
+                                        lvItem.SubItems(2).Tag = cmbDocDataClass.SelectedItem.ToString
+                                        lvItem.Checked = Boolean.Parse(sFDataValueType(i))
                                     End If
                                 Next
 
@@ -215,16 +215,16 @@ Public Class frmImportDocument
                                 DCFieldIds = linkinfoValues.FolDCFieldId.Split(",")
                                 sFDataValueType = linkinfoValues.FolDCFieldValueType.Split(",")
 
-                                Dim dastr As ListViewItem
+                                Dim lvItem As ListViewItem
                                 For i = 0 To UBound(CSVAssocFieldIds)
                                     If CSVAssocFieldIds(i) <> "" Then
-                                        dastr = lvwFolDataFldval.Items.Add(DCFieldNames(i))
-                                        dastr.SubItems(0).Tag = DCFieldIds(i)
-                                        dastr.SubItems.Add(linkinfoValues.CSVFieldName(CSVAssocFieldIds(i)))
-                                        dastr.SubItems(1).Tag = CSVAssocFieldIds(i)
-                                        dastr.SubItems.Add(cmbFolDataClass.SelectedItem)
-                                        dastr.SubItems(2).Tag = cmbFolDataClass.SelectedItem.ToString
-                                        dastr.Checked = Boolean.Parse(sFDataValueType(i))
+                                        lvItem = lvwFolDataFldval.Items.Add(DCFieldNames(i))
+                                        lvItem.SubItems(0).Tag = DCFieldIds(i)
+                                        lvItem.SubItems.Add(linkinfoValues.CSVFieldName(CSVAssocFieldIds(i)))
+                                        lvItem.SubItems(1).Tag = CSVAssocFieldIds(i)
+                                        lvItem.SubItems.Add(cmbFolDataClass.SelectedItem)
+                                        lvItem.SubItems(2).Tag = cmbFolDataClass.SelectedItem.ToString
+                                        lvItem.Checked = Boolean.Parse(sFDataValueType(i))
                                     End If
                                 Next
 
@@ -329,7 +329,7 @@ Public Class frmImportDocument
             GpBxFolMap.Enabled = True
             ' The id is read at the selected index of the parallel id list, so Items and
             ' AutoCompleteCustomSource must always be filled and cleared together.
-            Dim sdataClassId As String = cmbFolDataClass.AutoCompleteCustomSource.Item(cmbFolDataClass.SelectedIndex).ToString
+            Dim sdataClassId As String = cmbFolDataClass.AutoCompleteCustomSource.Item(cmbFolDataClass.SelectedIndex)
 
             'get the dataclass properties of the selected dataclass from de
             FolderdataFieldList = becalls.GetDataDefProp(sdataClassId)
@@ -433,16 +433,16 @@ Public Class frmImportDocument
                     End If
                 Next
 
-                Dim dastr As ListViewItem
-                dastr = lvwFolDataFldval.Items.Add(cmbFolDataClassFld.SelectedItem.ToString)
+                Dim lvItem As ListViewItem
+                lvItem = lvwFolDataFldval.Items.Add(cmbFolDataClassFld.SelectedItem.ToString)
                 ' The field's IndexId comes from the parallel id list; cmdOK passes it to
                 ' getDocOrFolfldType to look up type and length.
-                dastr.SubItems(0).Tag = cmbFolDataClassFld.AutoCompleteCustomSource.Item(cmbFolDataClassFld.SelectedIndex)
-                dastr.SubItems.Add(cmbFolCSVValue.SelectedItem.ToString)
+                lvItem.SubItems(0).Tag = cmbFolDataClassFld.AutoCompleteCustomSource.Item(cmbFolDataClassFld.SelectedIndex)
+                lvItem.SubItems.Add(cmbFolCSVValue.SelectedItem.ToString)
                 ' The tag holds the CSV column index, which cmdOK saves in CSVFolAssocFieldId.
-                dastr.SubItems(1).Tag = cmbFolCSVValue.SelectedIndex
-                dastr.SubItems.Add(cmbFolDataClass.SelectedItem.ToString)
-                dastr.SubItems(2).Tag = cmbFolDataClass.SelectedIndex
+                lvItem.SubItems(1).Tag = cmbFolCSVValue.SelectedIndex
+                lvItem.SubItems.Add(cmbFolDataClass.SelectedItem.ToString)
+                lvItem.SubItems(2).Tag = cmbFolDataClass.SelectedIndex
 
             Else
                 MessageBox.Show(My.Resources.str026, My.Resources.str025, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
@@ -531,13 +531,13 @@ Public Class frmImportDocument
                         End If
                     End If
                 Next
-                Dim dastr As ListViewItem
-                dastr = lvwDocDataFldval.Items.Add(cmbDocDataClassFld.SelectedItem.ToString)
-                dastr.SubItems(0).Tag = cmbDocDataClassFld.AutoCompleteCustomSource.Item(cmbDocDataClassFld.SelectedIndex)
-                dastr.SubItems.Add(cmbDocCSVValue.SelectedItem.ToString)
-                dastr.SubItems(1).Tag = cmbDocCSVValue.SelectedIndex
-                dastr.SubItems.Add(cmbDocDataClass.SelectedItem.ToString)
-                dastr.SubItems(2).Tag = cmbDocDataClass.SelectedIndex
+                Dim lvItem As ListViewItem
+                lvItem = lvwDocDataFldval.Items.Add(cmbDocDataClassFld.SelectedItem.ToString)
+                lvItem.SubItems(0).Tag = cmbDocDataClassFld.AutoCompleteCustomSource.Item(cmbDocDataClassFld.SelectedIndex)
+                lvItem.SubItems.Add(cmbDocCSVValue.SelectedItem.ToString)
+                lvItem.SubItems(1).Tag = cmbDocCSVValue.SelectedIndex
+                lvItem.SubItems.Add(cmbDocDataClass.SelectedItem.ToString)
+                lvItem.SubItems(2).Tag = cmbDocDataClass.SelectedIndex
             Else
                 MessageBox.Show(My.Resources.str026, My.Resources.str025, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             End If
@@ -577,10 +577,9 @@ Public Class frmImportDocument
 
         Dim i As Int16
         Dim linkinfoValues As TagLinkInformation
-        Dim l As Integer
-        Dim sDocClassName As String
+        Dim sDocErrDescription As String
         Dim resS As Short
-        Dim sFolClassName As String
+        Dim sFolErrDescription As String
         Dim DocDCFldId As String = ""
         Dim DocCSVFldId As String = ""
         Dim DocDCFldLength As String = ""
@@ -593,9 +592,9 @@ Public Class frmImportDocument
         Dim FolDCFldType As String = ""
         Dim FolDCFldName As String = ""
         Dim FolDCDatatype As String = ""
-        Dim ifldtype As Integer
-        Dim sFolClassFolName As String
-        Dim sDocClassFolName As String
+        Dim iFieldLength As Integer
+        Dim sFolFieldType As String
+        Dim sDocFieldType As String
         Try
             Me.Cursor = Cursors.WaitCursor
             ' A mapping name is required because it becomes the XML file name.
@@ -611,7 +610,7 @@ Public Class frmImportDocument
             linkinfoValues.DocDataClassId = cmbDocDataClass.AutoCompleteCustomSource.Item(cmbDocDataClass.SelectedIndex)
 
             linkinfoValues.FolDataClassName = cmbFolDataClass.SelectedItem
-            linkinfoValues.FolDataClassId = cmbFolDataClass.AutoCompleteCustomSource.Item(cmbFolDataClass.SelectedIndex).ToString
+            linkinfoValues.FolDataClassId = cmbFolDataClass.AutoCompleteCustomSource.Item(cmbFolDataClass.SelectedIndex)
             linkinfoValues.CSVFieldName = msDocImportCSVFile
             ' A disabled group means None was chosen. In that case only the association id, field
             ' id and field name lists are set, to empty.
@@ -619,12 +618,12 @@ Public Class frmImportDocument
 
                 If (Not Me.lvwDocDataFldval.Items.Count = 0) Then
                     For i = 0 To lvwDocDataFldval.Items.Count - 1
-                        sDocClassFolName = ""
-                        ifldtype = 0
+                        sDocFieldType = ""
+                        iFieldLength = 0
                         DocDCFldId += lvwDocDataFldval.Items.Item(i).SubItems(0).Tag.ToString() + ","
-                        ifldtype = getDocOrFolfldType(DocumentdataFieldList, lvwDocDataFldval.Items.Item(i).SubItems(0).Tag.ToString(), sDocClassFolName)
-                        DocDCFldType += sDocClassFolName & ","
-                        DocDCFldLength += ifldtype.ToString() + ","
+                        iFieldLength = getDocOrFolfldType(DocumentdataFieldList, lvwDocDataFldval.Items.Item(i).SubItems(0).Tag.ToString(), sDocFieldType)
+                        DocDCFldType += sDocFieldType & ","
+                        DocDCFldLength += iFieldLength.ToString() + ","
                         DocCSVFldId += lvwDocDataFldval.Items.Item(i).SubItems(1).Tag.ToString() + ","
                         DocDCFldName += lvwDocDataFldval.Items.Item(i).SubItems(0).Text + ","
                         ' The check box state is stored as "True" or "False" in the value-type
@@ -649,7 +648,7 @@ Public Class frmImportDocument
                     ' CSVDocAssocFieldId becomes ",,".
                     DocDataClassName = cmbDocDataClass.SelectedItem
 
-                    l = becalls.GetDataDefIDForName(DocDataClassName, iDocDataClassId, sDocClassName)
+                    becalls.GetDataDefIDForName(DocDataClassName, iDocDataClassId, sDocErrDescription)
 
                     DocDCFieldsList = becalls.GetDataDefProp(iDocDataClassId)
 
@@ -685,12 +684,12 @@ Public Class frmImportDocument
             If GpBxFolMap.Enabled Then
                 If (Not Me.lvwFolDataFldval.Items.Count = 0) Then
                     For i = 0 To lvwFolDataFldval.Items.Count - 1
-                        sFolClassFolName = ""
-                        ifldtype = 0
+                        sFolFieldType = ""
+                        iFieldLength = 0
                         FolDCFldId += lvwFolDataFldval.Items.Item(i).SubItems(0).Tag.ToString() + ","
-                        ifldtype = getDocOrFolfldType(FolderdataFieldList, lvwFolDataFldval.Items.Item(i).SubItems(0).Tag.ToString(), sFolClassFolName)
-                        FolDCFldType += sFolClassFolName & ","
-                        FolDCFldLength += ifldtype.ToString() + ","
+                        iFieldLength = getDocOrFolfldType(FolderdataFieldList, lvwFolDataFldval.Items.Item(i).SubItems(0).Tag.ToString(), sFolFieldType)
+                        FolDCFldType += sFolFieldType & ","
+                        FolDCFldLength += iFieldLength.ToString() + ","
                         FolCSVFldId += lvwFolDataFldval.Items.Item(i).SubItems(1).Tag.ToString() + ","
                         FolDCFldName += lvwFolDataFldval.Items.Item(i).SubItems(0).Text + ","
                         FolDCDatatype += lvwFolDataFldval.Items.Item(i).Checked.ToString + ","
@@ -706,7 +705,7 @@ Public Class frmImportDocument
                     ' Same fallback as for documents: all folder class fields are written with
                     ' empty CSV columns.
                     FolDataClassName = cmbFolDataClass.SelectedItem
-                    l = becalls.GetDataDefIDForName(FolDataClassName, IfolDataClassId, sFolClassName)
+                    becalls.GetDataDefIDForName(FolDataClassName, IfolDataClassId, sFolErrDescription)
 
                     folDCFieldsList = becalls.GetDataDefProp(IfolDataClassId)
 

@@ -8,7 +8,6 @@ Public Class frmRegister
 
 #Region "Private Member Variables"
     Dim SiteList() As TagSites
-    Dim mbRegisterRemCabinet As Boolean
     Dim udtcablist() As TagCabinetList
 #End Region
 
@@ -25,11 +24,7 @@ Public Class frmRegister
 #Region "Private Sub procedures"
 #Region "Destination Form Functions"
     Private Sub btnfrmRegClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnfrmRegClose.Click
-        Dim intResponse As Integer
-        intResponse = 1
-        If intResponse = 1 Then
-            Me.Close()
-        End If
+        Me.Close()
     End Sub
 
     Private Sub LoadResourceStrings()
@@ -50,7 +45,6 @@ Public Class frmRegister
     Private Sub cmdConnect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdConnect.Click
         Dim NoofCabs As Integer
         Dim ctr As Integer
-        Dim blnSiteLoop As Boolean
         Dim arrIPinOctaves() As String
 
         Try
@@ -62,7 +56,6 @@ Public Class frmRegister
             '************ Added condition to validate IP
             'That each octave in IP should only contain up to 3 digit values
             '*************
-            blnSiteLoop = True
             ' With IncludePromptAndLiterals the text always holds three dots, so Split gives four
             ' parts even when the box is empty.
             arrIPinOctaves = mskIPAdd.Text.Split("."c)
@@ -71,7 +64,6 @@ Public Class frmRegister
                 ' arrives as spaces. This blank test must run before CInt, which cannot parse
                 ' spaces.
                 If Trim(arrIPinOctaves.GetValue(ctr).ToString) = "" Then
-                    blnSiteLoop = False
                     Me.Enabled = True
                     MessageBox.Show(My.Resources.str027,
                      My.Resources.Str028, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -80,7 +72,6 @@ Public Class frmRegister
                 ' The mask admits only digits, up to 999 per octet, so only the upper bound needs
                 ' checking here.
                 If CInt(arrIPinOctaves.GetValue(ctr)) > 255 Then
-                    blnSiteLoop = False
                     Me.Enabled = True
                     MessageBox.Show(My.Resources.str027,
                      My.Resources.Str028, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -143,7 +134,6 @@ Public Class frmRegister
             cboCablist.Enabled = True
             lblCabinets.Enabled = True
 
-            mbRegisterRemCabinet = True
 
             ' Selecting index 0 raises SelectedIndexChanged, which loads the sites. The cabinet
             ' list must be filled first.
@@ -177,7 +167,7 @@ Public Class frmRegister
     Private Sub cboCabList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboCablist.SelectedIndexChanged
         Dim ctr As Integer
         Dim NoofSites As Integer
-        Dim Nocabs As Integer
+        Dim iStatus As Integer
 
         Try
 
@@ -192,7 +182,7 @@ Public Class frmRegister
 
             Cursor = Cursors.WaitCursor
 
-            SiteList = becalls.GetSiteListForCabinet(Trim(ParseConnectString(mskIPAdd.Text)), CInt(Trim(txtPortNo.Text)), glbCabinetName, Nocabs, NoofSites, sErrdescription)
+            SiteList = becalls.GetSiteListForCabinet(Trim(ParseConnectString(mskIPAdd.Text)), CInt(Trim(txtPortNo.Text)), glbCabinetName, iStatus, NoofSites, sErrdescription)
 
             Cursor = Cursors.Default
 
@@ -291,8 +281,7 @@ Public Class frmRegister
                 cablist(Upctr).PortId = Trim(txtPortNo.Text)
                 cablist(Upctr).Type = udtcablist(cboCablist.SelectedIndex).Type
                 cablist(Upctr).DBPath = udtcablist(cboCablist.SelectedIndex).DBPath
-                ' CShort requires the SiteId to fit in a Short.
-                cablist(Upctr).SiteId = CShort(SiteList(cboSites.SelectedIndex).SiteId)
+                cablist(Upctr).SiteId = SiteList(cboSites.SelectedIndex).SiteId
                 cablist(Upctr).userDbid = ""
                 cablist(Upctr).Isconnected = False
             Else
@@ -316,7 +305,7 @@ Public Class frmRegister
     ''' duplicate check is made here. SiteIndex receives the site id.
     ''' </summary>
     Public Function RegisterCabinet(ByVal ServerAddress As String, ByVal PortId As String, ByVal CabinetName As String, ByVal SiteIndex As String, ByVal CabinetType As String, ByVal Databasetype As String) As Integer
-        Dim cabinets As Integer
+        Dim iResult As Integer
         Try
             Dim xCabinet As XmlElement
             Dim xEl As XmlElement
@@ -329,8 +318,8 @@ Public Class frmRegister
 
             Dim xmlDoc As New XmlDocument
             Dim xmlRoot As XmlNode
-            Dim xCabinetTag As Integer
-            Dim bXmlTagInitialized As Boolean
+            Dim iCabinetsIndex As Integer
+            Dim bCabinetsFound As Boolean
             Dim strCabFileName As String
             Dim xnode As XmlNode
 
@@ -338,7 +327,7 @@ Public Class frmRegister
 
             ' Stops the load from resolving external DTDs or entities.
             xmlDoc.XmlResolver = Nothing
-            bXmlTagInitialized = False
+            bCabinetsFound = False
             strCabFileName = appPath & "\CabinetInfo.xml"
             ' A missing or malformed file throws here, and the function returns 0.
             xmlDoc.Load(strCabFileName)
@@ -346,16 +335,16 @@ Public Class frmRegister
 
             ' Only direct children of the root are searched. The first one named Cabinets is used.
             For intLoop = 0 To xmlRoot.ChildNodes.Count - 1
-                xnode = CType(xmlRoot.ChildNodes(intLoop), XmlNode)
+                xnode = xmlRoot.ChildNodes(intLoop)
                 If xnode.LocalName = "Cabinets" Then
-                    xCabinetTag = intLoop
-                    bXmlTagInitialized = True
+                    iCabinetsIndex = intLoop
+                    bCabinetsFound = True
                     Exit For
                 End If
             Next intLoop
 
-            If bXmlTagInitialized = True Then 'Cabinet node exists in the xml file
-                xEl = CType(xmlDoc.DocumentElement.ChildNodes(xCabinetTag), XmlElement)
+            If bCabinetsFound = True Then 'Cabinet node exists in the xml file
+                xEl = CType(xmlDoc.DocumentElement.ChildNodes(iCabinetsIndex), XmlElement)
             Else
                 xEl = xmlDoc.CreateElement("Cabinets")
                 xEl.InnerText = " "
@@ -393,14 +382,14 @@ Public Class frmRegister
 
             ' Rewrites the whole file.
             xmlDoc.Save(strCabFileName)
-            cabinets = 1
+            iResult = 1
         Catch ex As Exception
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
 
         End Try
 
-        Return cabinets
+        Return iResult
     End Function
 #End Region
 

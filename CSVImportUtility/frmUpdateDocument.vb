@@ -41,7 +41,7 @@ Public Class frmUpdateDocument
     Private Sub OpnFilDlgHDRCSVPath_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpnFilDlgHDRCSVPath.FileOk
         Try
             Me.Enabled = False
-            Dim FilePath As String = Trim(OpnFilDlgHDRCSVPath.FileName.ToString())
+            Dim FilePath As String = Trim(OpnFilDlgHDRCSVPath.FileName)
             ' Nothing here means the file gave no header fields. The user is warned and the dialog
             ' opens again.
             msUpdateDocCSVFile = ReadValuesFromFile(FilePath)
@@ -218,7 +218,7 @@ Public Class frmUpdateDocument
                             sSrchDataFldVAlueTypeArr = UpdateDetail.SrchDataFieldsValueType.Split(New Char() {","c})
 
                             For iLoop = 0 To UBound(sSrchCSV)
-                                Dim lvwSrchDataFldsValues As New ListViewItem
+                                Dim lvwSrchDataFldsValues As ListViewItem
                                 lvwSrchDataFldsValues = lvwSrchDataFldValue.Items.Add(sSrchDataFldArr(iLoop))
                                 lvwSrchDataFldsValues.SubItems(0).Tag = sSrchDataFldIdxArr(iLoop)
                                 ' sSrchCSV holds column positions into CSVFieldName, not column
@@ -249,7 +249,7 @@ Public Class frmUpdateDocument
                             sSrchDataFldVAlueTypeArr = UpdateDetail.AssocDataFieldsValueType.Split(New Char() {","c})
 
                             For iLoop = 0 To UBound(sSrchCSV)
-                                Dim lvwAssocDataFldsValues As New ListViewItem
+                                Dim lvwAssocDataFldsValues As ListViewItem
                                 lvwAssocDataFldsValues = lvwAssociateDataFldValue.Items.Add(sSrchDataFldArr(iLoop))
                                 lvwAssocDataFldsValues.SubItems(0).Tag = sSrchDataFldIdxArr(iLoop)
                                 lvwAssocDataFldsValues.SubItems.Add(UpdateDetail.CSVFieldName(CType(sSrchCSV(iLoop), Integer)))
@@ -307,15 +307,15 @@ Public Class frmUpdateDocument
         Try
 
             Dim iLoop As Integer
-            Dim searchDataClassName As String
-            Dim searchDataClassId As String
-            searchDataClassName = cmbAssDataClass.SelectedItem.ToString()
-            searchDataClassId = cmbAssDataClass.AutoCompleteCustomSource(cmbAssDataClass.SelectedIndex)
+            Dim assocDataClassName As String
+            Dim assocDataClassId As String
+            assocDataClassName = cmbAssDataClass.SelectedItem.ToString()
+            assocDataClassId = cmbAssDataClass.AutoCompleteCustomSource(cmbAssDataClass.SelectedIndex)
             lvwAssociateDataFldValue.Items.Clear()
 
             ' "None" disables the association inputs and skips loading fields. cmdOK then sees the
             ' list disabled and saves no association fields.
-            If searchDataClassName = "None" Then
+            If assocDataClassName = "None" Then
                 lblAssCSVFld.Enabled = False
                 lblAssDataFld.Enabled = False
                 CmbAssDataFld.Enabled = False
@@ -332,7 +332,7 @@ Public Class frmUpdateDocument
             lvwAssociateDataFldValue.Enabled = True
             BtnAssAdd.Enabled = True
             BtnAssRem.Enabled = True
-            assocdataFieldList = becalls.GetDataDefProp(CInt(searchDataClassId))
+            assocdataFieldList = becalls.GetDataDefProp(CInt(assocDataClassId))
 
             CmbAssDataFld.Items.Clear()
 
@@ -380,11 +380,11 @@ Public Class frmUpdateDocument
     Private Sub BtnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAdd.Click
         Try
             If Not IsSrchDataFieldInList(CmbDataField.SelectedItem.ToString()) Then
-                Dim lvwSrchDataFldsValues As New ListViewItem
+                Dim lvwSrchDataFldsValues As ListViewItem
                 lvwSrchDataFldsValues = lvwSrchDataFldValue.Items.Add(CmbDataField.SelectedItem.ToString())
                 ' The field's IndexId sits in AutoCompleteCustomSource at the same index as its
                 ' name in Items.
-                lvwSrchDataFldsValues.SubItems(0).Tag = CmbDataField.AutoCompleteCustomSource(CmbDataField.SelectedIndex).ToString()
+                lvwSrchDataFldsValues.SubItems(0).Tag = CmbDataField.AutoCompleteCustomSource(CmbDataField.SelectedIndex)
                 lvwSrchDataFldsValues.SubItems.Add(CmbCSVFld.SelectedItem.ToString())
                 ' The CSV Tag stores the column position rather than the text. Rows added here
                 ' hold an Integer and rows restored on load hold a String; cmdOK calls ToString,
@@ -480,9 +480,9 @@ Public Class frmUpdateDocument
     Private Sub BtnAssAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAssAdd.Click
         Try
             If Not IsAsaocDataFieldInList(CmbAssDataFld.SelectedItem.ToString()) Then
-                Dim lvwAssociateDataFldsValues As New ListViewItem
+                Dim lvwAssociateDataFldsValues As ListViewItem
                 lvwAssociateDataFldsValues = lvwAssociateDataFldValue.Items.Add(CmbAssDataFld.SelectedItem.ToString())
-                lvwAssociateDataFldsValues.SubItems(0).Tag = CmbAssDataFld.AutoCompleteCustomSource(CmbAssDataFld.SelectedIndex).ToString()
+                lvwAssociateDataFldsValues.SubItems(0).Tag = CmbAssDataFld.AutoCompleteCustomSource(CmbAssDataFld.SelectedIndex)
                 lvwAssociateDataFldsValues.SubItems.Add(cmbAssCSVFld.SelectedItem.ToString())
                 lvwAssociateDataFldsValues.SubItems(1).Tag = cmbAssCSVFld.SelectedIndex
             Else

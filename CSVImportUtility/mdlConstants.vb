@@ -72,7 +72,7 @@ Module mdlConstants
     ''' <summary>
     ''' Holds a forward slash. CONST_BACKSLASH holds "\".
     ''' </summary>
-    Public Const CONSTANT_BACKSLASH As String = "/"
+    Public Const CONSTANT_FORWARDSLASH As String = "/"
 
     Public Const DATETIME_TYPE As String = "D"
     Public Const STRING_TYPE As String = "S"

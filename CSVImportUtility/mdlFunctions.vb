@@ -113,7 +113,7 @@ Module mdlFunctions
                     ReDim Preserve cablist(ix)
                     ' A Cabinet missing any of these five child elements throws, and the whole
                     ' call then returns Nothing.
-                    cablist(ix).Name = AllNodes(ix).Item("Name").InnerText.ToString()
+                    cablist(ix).Name = AllNodes(ix).Item("Name").InnerText
                     cablist(ix).ServerAddress = AllNodes(ix).Item("ServerAddress").InnerText
                     cablist(ix).PortId = AllNodes(ix).Item("PortId").InnerText
                     cablist(ix).Type = AllNodes(ix).Item("CabinetType").InnerText
@@ -146,31 +146,31 @@ Module mdlFunctions
     Function RemoveCabinet(ByVal sCabinetName As String) As Integer
         Dim AllNodes As XmlNodeList
         Dim sXPathQuery As String
-        Dim FolvNode As XmlNode
-        Dim Foldernode As XmlNodeList
-        Dim Parentnode As String
+        Dim CabinetNode As XmlNode
+        Dim CabinetsNodes As XmlNodeList
+        Dim sCabinetsXPath As String
         Try
             Dim xmlDoc As New XmlDocument
             Dim sFileName = appPath & "\CabinetInfo.xml"
             xmlDoc.Load(sFileName)
             sXPathQuery = "/CabinetInformation/Cabinets/Cabinet"
-            Parentnode = "/CabinetInformation/Cabinets"
+            sCabinetsXPath = "/CabinetInformation/Cabinets"
             AllNodes = xmlDoc.SelectNodes(sXPathQuery)
-            Foldernode = xmlDoc.SelectNodes(Parentnode)
+            CabinetsNodes = xmlDoc.SelectNodes(sCabinetsXPath)
 
             If Not AllNodes Is Nothing Then
                 For i As Integer = 0 To AllNodes.Count - 1
                     ' Matching is exact and case-sensitive. The loop does not stop at a match, so
                     ' with duplicate names the last one is removed.
                     If (AllNodes.Item(i).Item("Name").InnerText = sCabinetName) Then
-                        FolvNode = AllNodes.Item(i)
+                        CabinetNode = AllNodes.Item(i)
                     End If
                 Next
             End If
 
-            ' If no name matched, FolvNode is Nothing and RemoveChild throws; the error is logged
+            ' If no name matched, CabinetNode is Nothing and RemoveChild throws; the error is logged
             ' and the file is not saved. The in-memory cablist is not changed here.
-            Foldernode(0).RemoveChild(FolvNode)
+            CabinetsNodes(0).RemoveChild(CabinetNode)
             xmlDoc.Save(sFileName)
         Catch exc As Exception
             CSVLog.WriteLog(exc.Message)
@@ -187,7 +187,7 @@ Module mdlFunctions
                     ' The server address and port are set for the matched cabinet even when it is
                     ' not connected; the site id is set only when it is.
                     Mirario.mdlGlobal.ServerAddress = cablist(i).ServerAddress
-                    Mirario.mdlGlobal.Port = cablist(i).PortId.ToString()
+                    Mirario.mdlGlobal.Port = cablist(i).PortId
                     If cablist(i).Isconnected = True Then
                         sDbId = cablist(i).userDbid
                         Mirario.mdlGlobal.glbSiteId = cablist(i).SiteId
@@ -560,7 +560,7 @@ Module mdlFunctions
         Try
             Dim strIniPath As String = appPath + "\CSV.ini"
             Dim strLine As String
-            Dim sTrimedLine As String
+            Dim sKey As String
             Dim returnvalue As Integer
             objfile = File.OpenText(strIniPath)
             While (objfile.EndOfStream = False)
@@ -569,8 +569,8 @@ Module mdlFunctions
                 ' without spaces. The value is everything after it, so "BatchSize=200" gives 200.
                 ' A later BatchSize line overrides an earlier one.
                 If strLine.IndexOf("=") >= 0 Then
-                    sTrimedLine = strLine.Substring(0, strLine.IndexOf("="))
-                    If sTrimedLine.Equals("BatchSize") Then
+                    sKey = strLine.Substring(0, strLine.IndexOf("="))
+                    If sKey.Equals("BatchSize") Then
                         returnvalue = CType(strLine.Substring(strLine.IndexOf("=") + 1), Integer)
                     End If
                 End If
@@ -581,11 +581,10 @@ Module mdlFunctions
             Return returnvalue
         Catch ex As Exception
             ' A missing CSV.ini, or a value that does not convert to Integer, falls back to 500.
-            Dim returnvalue = 500
             If objfile IsNot Nothing Then objfile.Close()
             CSVLog.WriteLog(ex.Message)
             CSVLog.WriteLog(ex.StackTrace)
-            Return returnvalue
+            Return 500
         End Try
     End Function
 End Module
